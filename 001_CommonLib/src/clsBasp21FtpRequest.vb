@@ -37,6 +37,8 @@ Public Class clsBasp21FtpRequest : Implements IDisposable
     Public Enum LISTTYPE
         LIST = 2
         NLST = 3
+        LT_FILE = NLST
+        LT_DIR = LIST
     End Enum
 
     Protected disposed As Boolean = False

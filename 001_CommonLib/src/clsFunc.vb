@@ -34,7 +34,7 @@ Public Class clsFunc
     ''' <param name="MStyle">表示ダイアログスタイル</param>
     ''' <param name="ExAppend">エラーメッセージ付加テキスト</param>
     ''' <returns>ダイアログボックス結果</returns>
-    Public Shared Function ShowMessage(ByVal defCode As String, ByVal MStyle As MsgBoxStyle, Optional ByVal ExAppend As String = "") As MsgBoxResult
+    Public Shared Function ShowMessage(ByVal defCode As String, Optional ByVal MStyle As MsgBoxStyle = MsgBoxStyle.OkOnly, Optional ByVal ExAppend As String = "") As MsgBoxResult
         ' The message text comes from the code; ExAppend, when given, goes on a new line.
         Dim errMsg As String = MyConst.MsAcc.To_String(defCode)
         If (Not ExAppend.Equals(String.Empty)) Then

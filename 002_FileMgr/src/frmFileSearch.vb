@@ -68,7 +68,7 @@ Public Class frmFileSearch
             ' Exit Sub still runs the Finally block, so both forms are re-enabled. The grid stays
             ' bound to the now-empty table.
             If _dt.Rows.Count = 0 Then
-                CommonLib.ShowMessage("S02", MsgBoxStyle.Information)
+                CommonLib.clsFunc.ShowMessage("S02", MsgBoxStyle.Information)
                 Exit Sub
             End If
 
