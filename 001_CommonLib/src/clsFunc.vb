@@ -18,13 +18,13 @@ Public Class clsFunc
  ByVal lpDefault As String, _
  ByVal lpReturnedString As System.Text.StringBuilder, _
  ByVal nSize As Integer, _
- ByVal lpFileName As String) As Integer
+ <Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.LPStr)> ByVal lpFileName As String) As Integer
 
     Public Declare Function WritePrivateProfileString Lib "KERNEL32.DLL" Alias "WritePrivateProfileStringA" _
 (ByVal lpAppName As String, _
  ByVal lpKeyName As String, _
- ByVal lpString As String, _
- ByVal lpFileName As String) As Integer
+ <Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.LPStr)> ByVal lpString As String, _
+ <Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.LPStr)> ByVal lpFileName As String) As Integer
 
     Private Shared Buffer As System.Text.StringBuilder
     ''' <summary>
