@@ -72,7 +72,6 @@ Public Class frmFileSearch
                 Exit Sub
             End If
 
-            Me.dgvList.DataSource = Nothing
             Me.dgvList.DataSource = _dt
             Me.SelectButtonCtrl(True)
 

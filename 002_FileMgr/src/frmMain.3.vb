@@ -512,7 +512,7 @@ Partial Public Class frmMain
                     Call FtpConnect(clsFTP)
 
                     'リネームしようとしているファイル名に該当するファイルが存在するかどうか
-                    If clsFTP.GetDirListForExist(_SelectNodeFile.Replace("\", "/"), strAfterName) Then
+                    If clsFTP.GetDirListForExist(strFtpDefaultPath & strLocalDirPath, strAfterName) Then
                         clsFunc.ShowMessage("E47", MsgBoxStyle.Information, "")
                         Call clsFTP.Disconnect()
                         Exit Sub
@@ -595,11 +595,9 @@ Partial Public Class frmMain
                             Dim datRow As Ds.dtManageRow
                             Dim strResultFlName As String
 
-                            ' Both arrays have exactly one slot. This matches the loop below,
-                            ' which handles only the first matched row before Exit For, so intCnt
-                            ' is 0 when they are filled.
-                            ReDim strArgumentPathBefore(0)
-                            ReDim strArgumentPathAfter(0)
+                            ' One slot for each matched row: the file and its history files.
+                            ReDim strArgumentPathBefore(selectrow.Length - 1)
+                            ReDim strArgumentPathAfter(selectrow.Length - 1)
 
                             '履歴等レコードが存在する場合
                             For Each workrow As Ds.dtManageRow In selectrow
@@ -648,10 +646,6 @@ Partial Public Class frmMain
                                 .Rows.Add(datRow)
                                 datRow = Nothing
                                 intCnt += 1
-
-                                ' Leaves after the first matched row, so only one server file is
-                                ' renamed per run.
-                                Exit For
                             Next
 
                         Else

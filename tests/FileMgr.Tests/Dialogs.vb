@@ -12,7 +12,6 @@ Public Class Dialogs
     Private ReadOnly _answers As New Queue(Of Action(Of Form))
     Private ReadOnly _seen As New List(Of Form)
     Public ReadOnly Messages As New List(Of String)
-    Public ReadOnly Opened As New List(Of String)
 
     Public Sub New()
         _timer.Start()
@@ -58,14 +57,19 @@ Public Class Dialogs
         For Each f As Form In Application.OpenForms.Cast(Of Form)().ToArray()
             If Not f.Modal OrElse Not f.Visible OrElse _seen.Contains(f) Then Continue For
             _seen.Add(f)
-            Opened.Add(f.GetType().Name)
             Dim isMessage As Boolean = f.GetType().Name = "MessageBoxForm"
             If isMessage Then Messages.Add(Field(Of String)(f, "msgbox_text"))
-            If _answers.Count > 0 Then
-                _answers.Dequeue()(f)
-            ElseIf isMessage Then
-                f.DialogResult = DialogResult.OK
-            End If
+            Try
+                If _answers.Count > 0 Then
+                    _answers.Dequeue()(f)
+                ElseIf isMessage Then
+                    f.DialogResult = DialogResult.OK
+                End If
+            Catch ex As Exception
+                ' An answer meant for another dialog: recorded, and this one is cancelled.
+                Messages.Add("! " & f.GetType().Name & ": " & ex.Message)
+                f.DialogResult = DialogResult.Cancel
+            End Try
         Next
     End Sub
 

@@ -12,9 +12,18 @@ Public Class MainWindow
     Public ReadOnly Dialogs As New Dialogs
     Public ReadOnly Folder As String
 
-    Public Sub New(Optional ByVal connect As Boolean = True, Optional ByVal userName As String = "yamada")
+    ''' <summary>The initial folder, "root" under Folder; setup may put files there first.</summary>
+    Public ReadOnly Root As String
+
+    Public Sub New(Optional ByVal connect As Boolean = True, Optional ByVal userName As String = "yamada",
+                   Optional ByVal setup As Action(Of clsBasp21FtpRequest, String) = Nothing)
         Folder = TestEnv.NewServerFolder()
-        WriteSettings(Folder & "/root", userName)
+        Root = Folder & "/root"
+        Using ftp As clsBasp21FtpRequest = TestEnv.Connect()
+            ftp.CreateDir(Root)
+            If setup IsNot Nothing Then setup(ftp, Root)
+        End Using
+        WriteSettings(Root, userName)
         File.Delete(TestEnv.InstallRoot & "/Temp/darPath")
         FileMgr.My.MyProject.Forms.frmMain = Nothing
         Form = FileMgr.My.MyProject.Forms.frmMain
@@ -23,10 +32,10 @@ Public Class MainWindow
         If connect Then
             Assert.That(Dialogs.Showed("E99"), [Is].True)
             Assert.That(Run("GetDsConfig"), [Is].True)
-            Dialogs.Reply(DialogResult.OK)
             Form.DispRemake()
-            Assert.That(Dialogs.Showed("S03"), [Is].True)
+            Assert.That(Form.tvDirBrowser.Nodes(0).Text, [Is].EqualTo("root"))
         End If
+        Dialogs.Messages.Clear()
     End Sub
 
     Public Shared Sub WriteSettings(ByVal defaultPath As String, ByVal userName As String)

@@ -12,6 +12,8 @@ Public Class TestEnv
     Public Const FtpUser As String = "rireki"
     Public Const FtpPassword As String = "rireki"
     Public Shared InstallRoot As String
+    ''' <summary>Where ftp/start's account keeps the server's files, for setting their times.</summary>
+    Public Const ServerRoot As String = "/srv/rireki"
 
     <OneTimeSetUp>
     Public Sub CreateInstallFolder()
@@ -44,6 +46,11 @@ Public Class TestEnv
         File.WriteAllText(Path.Combine(dir, name), text, System.Text.Encoding.GetEncoding(932))
         Assert.That(ftp.ExecUpLoad(folder, Path.Combine(dir, name)), [Is].True, ftp.Reply)
         Directory.Delete(dir, True)
+    End Sub
+
+    ''' <summary>Writes ManagementFile.csv into the folder, one line a row, fields given with "|".</summary>
+    Public Shared Sub PutManagement(ByVal ftp As clsBasp21FtpRequest, ByVal folder As String, ParamArray rows() As String)
+        PutText(ftp, folder, "ManagementFile.csv", String.Join("", rows.Select(Function(r) r.Replace("|", vbTab) & vbCrLf)))
     End Sub
 
     ''' <summary>Downloads a server file and returns its text (code page 932), or Nothing.</summary>
