@@ -588,8 +588,8 @@ Public Class clsBasp21FtpRequest : Implements IDisposable
         Return bIsExist
     End Function
     ''' <summary>
-    ''' Lists the directory once and returns each input path whose file part (the text after the
-    ''' last backslash) exists on the server. A _nnn suffix is ignored, as in
+    ''' Lists the directory once and returns each input path whose file part (Path.GetFileName)
+    ''' exists on the server. A _nnn suffix is ignored, as in
     ''' GetDirListForExist.
     ''' </summary>
     Public Function GetDirListForAllExist(strCurrentDir As String, strCheckFilePathName As String()) As ArrayList
@@ -604,7 +604,7 @@ Public Class clsBasp21FtpRequest : Implements IDisposable
                 For ii As Integer = 0 To UBound(strCheckFilePathName)
                     For Each strDirFile In vntFtpLs3
                         '▼ユニーク・ファイル名の調整▼
-                        Dim strTmpName As String = strCheckFilePathName(ii).Substring(strCheckFilePathName(ii).LastIndexOf("\") + 1)
+                        Dim strTmpName As String = System.IO.Path.GetFileName(strCheckFilePathName(ii))
                         Dim strBeforDirFile As String = strDirFile.ToString()
                         Dim strTmpCheckFileName As String = strTmpName
                         Dim regStr As String = ("_\d\d\d$")
@@ -628,7 +628,7 @@ Public Class clsBasp21FtpRequest : Implements IDisposable
                     Next
 
                     '-fファイルが存在していない場合にも追加
-                    Dim strTmpNon As String = strCheckFilePathName(ii).Substring(strCheckFilePathName(ii).LastIndexOf("\") + 1)
+                    Dim strTmpNon As String = System.IO.Path.GetFileName(strCheckFilePathName(ii))
                     ' Names starting or ending with a dot are always included, so a name that
                     ' also matched above appears twice. An empty file part makes Substring
                     ' throw, and only the paths collected so far are returned.

@@ -347,6 +347,7 @@ Partial Public Class frmMain
                 ' OpenFileDialogオブジェクトの FileNameプロパティにはオフィス文書のファイル名が入ります。
 
                 Dim rtnPath As String = _Ds.dtConfig.Rows(0).Item(_Ds.dtConfig.colFtpDefPathColumn).ToString
+                Dim lockPath As String = _Ds.dtConfig.Rows(0).Item(_Ds.dtConfig.colFtpDefFilePathColumn).ToString
                 Dim selectPath As String = rtnPath
                 Dim SelectedNodeString As String = ""
                 If lvFileView.Focused Then
@@ -389,8 +390,8 @@ Partial Public Class frmMain
                 End If
 
                 Dim shname As String = openFileDlg.FileName
-                ' Keeps only the part after the last "\", e.g. "C:\work\a.txt" becomes "a.txt".
-                Dim shname2 As String = shname.Substring(shname.LastIndexOf("\") + 1)
+                ' Keeps only the file name, e.g. "C:\work\a.txt" becomes "a.txt".
+                Dim shname2 As String = System.IO.Path.GetFileName(shname)
 
                 Dim tempEx() As String = _Ds.dtConfig.Rows(0).Item(_Ds.dtConfig.colExtensionColumn).ToString.Replace(".", "").Split(";"c)
 
@@ -438,12 +439,12 @@ Partial Public Class frmMain
 
                         Dim uselockUID As String = String.Empty
 
-                        ' The lock lives at the configured root (rtnPath), not in the target
-                        ' folder, so only one upload at a time is allowed across all users and
-                        ' folders. Once the lock is uploaded, every exit path below must call
-                        ' RemoveUpLockFile (duplicate name, failed upload, success), or other
-                        ' users stay blocked by E34.
-                        If clsManage.IsExistUpLockFile(ftp, rtnPath, localLockFilePath, uselockUID) Then
+                        ' The lock lives in the initial folder (lockPath), as for the drop
+                        ' uploads, not in the target folder, so only one upload at a time is
+                        ' allowed across all users and folders. Once the lock is uploaded, every
+                        ' exit path below must call RemoveUpLockFile (duplicate name, failed
+                        ' upload, success), or other users stay blocked by E34.
+                        If clsManage.IsExistUpLockFile(ftp, lockPath, localLockFilePath, uselockUID) Then
                             ' すでに使用中の場合は中止
 
                             ftp.Disconnect()
@@ -455,7 +456,7 @@ Partial Public Class frmMain
                         Else
                             ' ファイル操作用のロックファイルを作成
                             CreateUpLockFile(localLockFilePath)
-                            If Not ftp.ExecUpLoad(rtnPath, localLockFilePath) Then
+                            If Not ftp.ExecUpLoad(lockPath, localLockFilePath) Then
                                 ftp.Disconnect()
 
                                 ' ロックファイルのアップロードに失敗
@@ -467,7 +468,7 @@ Partial Public Class frmMain
                         ' アップロードしようとしているファイルがすでにあるかのチェック
                         If ftp.GetDirListForExist(selectPath, shname2) Then
                             Call ShowMessage("E28", MsgBoxStyle.Exclamation, vbCrLf + "処理を終了します。")
-                            clsManage.RemoveUpLockFile(ftp, rtnPath)
+                            clsManage.RemoveUpLockFile(ftp, lockPath)
 
                             ftp.Disconnect()
                             Exit Sub
@@ -479,7 +480,7 @@ Partial Public Class frmMain
                             System.IO.File.Move(shname, clsFunc.GetRegistry() & "\Temp\" & shname2)
                             If Not ftp.ExecUpLoad(selectPath, clsFunc.GetRegistry() & "\Temp\" & shname2) Then
                                 System.IO.File.Delete(clsFunc.GetRegistry() & "\Temp\" & shname2)
-                                clsManage.RemoveUpLockFile(ftp, rtnPath)
+                                clsManage.RemoveUpLockFile(ftp, lockPath)
                                 ftp.Disconnect()
                                 Throw New Exception(ftp.Reply)
                             End If
@@ -487,7 +488,7 @@ Partial Public Class frmMain
                         Else
                             If Not ftp.ExecUpLoad(selectPath, openFileDlg.FileName) Then
 
-                                clsManage.RemoveUpLockFile(ftp, rtnPath)
+                                clsManage.RemoveUpLockFile(ftp, lockPath)
                                 ftp.Disconnect()
 
                                 Throw New Exception(ftp.Reply)
@@ -498,7 +499,7 @@ Partial Public Class frmMain
 
                     ProcessInfoSet("サーバーに最後の処理を行っています。")
 
-                    clsManage.RemoveUpLockFile(ftp, rtnPath)
+                    clsManage.RemoveUpLockFile(ftp, lockPath)
 
                     ' The list is refreshed over the same connection before disconnecting, so it
                     ' already shows the new file.

@@ -84,8 +84,8 @@ Public Class CommonLibTests
         Assert.That(_ftp.GetDirListForExist(_folder, "Report.pdf"), [Is].False)
         Assert.That(_ftp.GetDirListForExist(_folder, "report_001.pdf"), [Is].False)
 
-        Dim found As ArrayList = _ftp.GetDirListForAllExist(_folder, {"C:\work\report.pdf", "C:\work\other.pdf", "C:\work\.hidden"})
-        Assert.That(found.ToArray(), [Is].EqualTo({"C:\work\report.pdf", "C:\work\.hidden"}))
+        Dim found As ArrayList = _ftp.GetDirListForAllExist(_folder, {"C:\work\report.pdf", "C:\work\other.pdf", "/home/u/memo", "C:\work\.hidden"})
+        Assert.That(found.ToArray(), [Is].EqualTo({"C:\work\report.pdf", "/home/u/memo", "C:\work\.hidden"}))
     End Sub
 
     <Test>
