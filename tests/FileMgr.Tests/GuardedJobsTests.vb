@@ -255,6 +255,19 @@ Public Class GuardedJobsTests
         End Using
     End Sub
 
+    ''' <summary>What both cancel handlers run on the server: the row unlocked, the list reloaded.</summary>
+    Private Shared Sub ReleaseCheckOut(ByVal main As MainWindow)
+        Using ftp As New clsBasp21FtpRequest
+            main.Form.FtpConnect(ftp)
+            main.Form._Ds.dtManage.Clear()
+            main.Run("GetDsManage", ftp)
+            ReplaceRow(main, CStr(main.Run("SelectedFile", "a.txt")), "0", "", "", "suzuki")
+            main.Run("CreateManageFile")
+            Assert.That(ftp.ExecUpLoad(main.Root, Temp("ManagementFile.csv")), [Is].True)
+            main.Run("SetFileView", main.Run("GetFtpServerList", main.Form.SelectedDir(), True, ftp))
+        End Using
+    End Sub
+
     <Test>
     Public Sub CancelCheckOut_UnlocksTheRowAndRemovesTheLocalCopy()
         Using main As New MainWindow(setup:=CheckedOut("yamada"))
@@ -262,17 +275,9 @@ Public Class GuardedJobsTests
             Dim item As ListViewItem = main.Form.lvFileView.SelectedItems(0)
             Assert.That(item.SubItems(4).Text, [Is].EqualTo(Config(main, main.Form._Ds.dtConfig.colUserNameColumn)), "E17 / E18")
             Dim localDir As String = TestEnv.InstallRoot & "\Temp\" & item.SubItems(5).Text.Replace("/", "").Replace(" ", "").Replace(":", "") & "\"
-            Using ftp As New clsBasp21FtpRequest
-                main.Form.FtpConnect(ftp)
-                main.Form._Ds.dtManage.Clear()
-                main.Run("GetDsManage", ftp)
-                ReplaceRow(main, CStr(main.Run("SelectedFile", "a.txt")), "0", "", "", "suzuki")
-                main.Run("CreateManageFile")
-                Assert.That(ftp.ExecUpLoad(main.Root, Temp("ManagementFile.csv")), [Is].True)
-                main.Run("SetFileView", main.Run("GetFtpServerList", main.Form.SelectedDir(), True, ftp))
-                main.Run("SetFileInfo", 0)
-                main.Run("ReNameDsManage")
-            End Using
+            ReleaseCheckOut(main)
+            main.Run("SetFileInfo", 0)
+            main.Run("ReNameDsManage")
             File.Delete(localDir & "a.txt")
             Directory.Delete(localDir)
             Assert.That(Manage(main), [Is].EqualTo({"1|0|0|/root/a.txt||||suzuki"}))
@@ -286,15 +291,7 @@ Public Class GuardedJobsTests
         Using main As New MainWindow(setup:=CheckedOut("suzuki"))
             main.SelectFile("a.txt")
             Assert.That(main.Form.lvFileView.SelectedItems(0).SubItems(4).Text, [Is].EqualTo("suzuki"), "E24 asks first")
-            Using ftp As New clsBasp21FtpRequest
-                main.Form.FtpConnect(ftp)
-                main.Form._Ds.dtManage.Clear()
-                main.Run("GetDsManage", ftp)
-                ReplaceRow(main, CStr(main.Run("SelectedFile", "a.txt")), "0", "", "", "suzuki")
-                main.Run("CreateManageFile")
-                Assert.That(ftp.ExecUpLoad(main.Root, Temp("ManagementFile.csv")), [Is].True)
-                main.Run("SetFileView", main.Run("GetFtpServerList", main.Form.SelectedDir(), True, ftp))
-            End Using
+            ReleaseCheckOut(main)
             Assert.That(Manage(main), [Is].EqualTo({"1|0|0|/root/a.txt||||suzuki"}))
             Assert.That(main.Form.lvFileView.Items(0).SubItems(4).Text, [Is].Empty)
         End Using
