@@ -25,4 +25,37 @@ Public Class StartTests
         Assert.That(seen, [Is].EqualTo("ＴＤ履歴くん|0|4|True"))
     End Sub
 
+    <Test>
+    Public Sub Start_BehindTheChecks_LoadsTheFolderRestoresTheLastOneAndClearsOwnStaleLocks()
+        Using main As New MainWindow(connect:=False, setup:=Sub(ftp, root)
+                                                                ftp.CreateDir(root & "/sub")
+                                                                TestEnv.PutText(ftp, root, "a.txt", "a")
+                                                                TestEnv.PutText(ftp, root & "/sub", "b.txt", "b")
+                                                                TestEnv.PutManagement(ftp, root, "1|0|0|/root/a.txt||||suzuki")
+                                                                TestEnv.PutText(ftp, root, "ManagementFileLock.txt", "yamada" & vbCrLf)
+                                                                TestEnv.PutText(ftp, root, "NewUploadLock.txt", "suzuki" & vbCrLf)
+                                                            End Sub)
+            File.WriteAllText(TestEnv.InstallRoot & "/Temp/darPath", "/root/sub")
+            Assert.That(main.Run("GetDsConfig"), [Is].True)
+            main.Run("ClearLocalTemp")
+            Using ftp As New clsBasp21FtpRequest
+                main.Form.FtpConnect(ftp)
+                main.Run("InitFormLoad", ftp, True)
+                main.Run("ControlFileTimeCheck", ftp)
+                main.Run("SetDirBrowser", main.Run("GetFtpServerList", "", False, ftp), ftp)
+                main.Run("SetFileView", main.Run("GetFtpServerList", main.Form.SelectedDir(), True, ftp))
+                main.Run("SetRirekiFileView")
+                Assert.That(main.Rows().Select(Function(r) r.Split("|"c)(1)), [Is].EqualTo({"sub", "a.txt"}))
+                Assert.That(main.Rows()(1), Does.EndWith("||||suzuki"))
+                main.Form._SelectNodeFile = main.Form.SelectedDir().Substring(1)
+                main.Run("InitialDar", main.Run("getInitialDarPath"))
+                main.Run("ClearLockFile", ftp)
+                Assert.That(ftp.GetDirListForExist(main.Root, "ManagementFileLock.txt"), [Is].False, "own lock cleared")
+                Assert.That(ftp.GetDirListForExist(main.Root, "NewUploadLock.txt"), [Is].True, "another user's lock kept")
+            End Using
+            Assert.That(main.Form.SelectedDir(), [Is].EqualTo("/root/sub"))
+            Assert.That(main.Rows().Select(Function(r) r.Split("|"c)(1)), [Is].EqualTo({"b.txt"}))
+        End Using
+    End Sub
+
 End Class
