@@ -76,12 +76,11 @@ Public Class clsBasp21FtpRequest : Implements IDisposable
             If Not System.IO.File.Exists(strLogPath) Then
                 System.IO.File.Create(strLogPath).Close()
             End If
-            ' This method leaves the library log closed; the file is read and rewritten only
-            ' after CloseLog.
+            ' The file is read and rewritten only after CloseLog.
             Me._objBaspFtp.OpenLog(strLogPath, 1)
             Me._objBaspFtp.CloseLog()
             ' Reading and rewriting use the same code page so that multibyte text survives the
-            ' trim.
+            ' trim. The log is opened again afterwards for this session.
             Dim sr As System.IO.StreamReader = New System.IO.StreamReader(strLogPath, System.Text.Encoding.GetEncoding(932))
             Dim intLine = 0
             Do While sr.Peek() > -1
@@ -98,6 +97,7 @@ Public Class clsBasp21FtpRequest : Implements IDisposable
                 Next
                 sw.Close()
             End If
+            Me._objBaspFtp.OpenLog(strLogPath, 1)
         Catch ex As Exception
         End Try
     End Sub
@@ -288,11 +288,11 @@ Public Class clsBasp21FtpRequest : Implements IDisposable
                         ElseIf strDirFile.ToString.StartsWith("dr") And Not strReturnOnlyFileName = "." And Not strReturnOnlyFileName = ".." Then
                             For i As Integer = 0 To UBound(strNoFiles)
                                 If strReturnOnlyFileName.Equals(strNoFiles(i)) Then
-                                    isDir = False
+                                    isDir = True
                                     Exit For
                                 Else
                                     If (strReturnOnlyFileName.Length = 28) AndAlso (strReturnOnlyFileName.Substring(0, 2) = "AC") Then
-                                        isDir = False
+                                        isDir = True
                                         Exit For
                                     End If
                                 End If
@@ -314,6 +314,8 @@ Public Class clsBasp21FtpRequest : Implements IDisposable
                 Dim vntFtpLs2 = Me._objBaspFtp.GetDir(strCurrentDir, enmListType)
                 strReply = Me._objBaspFtp.GetReply()
                 LISTSORT(vntFtpLs2)
+                ' With IsFiles the long lines are cut down to bare names first.
+                If IsFiles Then LISTConvNLST(vntFtpLs2, strCurrentDir)
                 If (Information.IsArray(vntFtpLs2)) Then
 
                     '除外ファイル
@@ -324,8 +326,7 @@ Public Class clsBasp21FtpRequest : Implements IDisposable
                     Dim strFileAry As String = Nothing
                     Dim strUpdateTimeStamp As String = Nothing
                     For Each strDirFile In vntFtpLs2
-                        ' With IsFiles, each raw entry as returned by the server is compared
-                        ' with the excluded names.
+                        ' With IsFiles, each bare name is compared with the excluded names.
                         If IsFiles Then
                             '除外ファイル
                             For i As Integer = 0 To UBound(strNoFiles)
@@ -629,10 +630,10 @@ Public Class clsBasp21FtpRequest : Implements IDisposable
 
                     '-fファイルが存在していない場合にも追加
                     Dim strTmpNon As String = System.IO.Path.GetFileName(strCheckFilePathName(ii))
-                    ' Names starting or ending with a dot are always included, so a name that
-                    ' also matched above appears twice. An empty file part makes Substring
-                    ' throw, and only the paths collected so far are returned.
-                    If strTmpNon.Substring(0, 1) = "." Or strTmpNon.Substring(strTmpNon.Length - 1, 1) = "." Then
+                    ' Names starting or ending with a dot are always included, once. An empty
+                    ' file part makes Substring throw, and only the paths collected so far are
+                    ' returned.
+                    If (strTmpNon.Substring(0, 1) = "." Or strTmpNon.Substring(strTmpNon.Length - 1, 1) = ".") AndAlso Not aryFilePathName.Contains(strCheckFilePathName(ii)) Then
                         aryFilePathName.Add(strCheckFilePathName(ii))
                     End If
                 Next
@@ -829,9 +830,9 @@ Public Class clsBasp21FtpRequest : Implements IDisposable
                 For Each strDirFile In vntFtpLs2
                     strFile = strDirFile
 
-                    ' An entry counts when it starts with "d" and contains strFileName
-                    ' anywhere in the line, not only as the whole name.
-                    If (InStr(strFile, strFileName) > 0 AndAlso strFile.StartsWith("d")) Then
+                    ' An entry counts when it starts with "d" and its name, the rest of the
+                    ' line after the eight detail fields, is strFileName.
+                    If (strFile.Substring(System.Text.RegularExpressions.Regex.Match(strFile, "^(\S+\s+){8}").Length).Equals(strFileName) AndAlso strFile.StartsWith("d")) Then
                         bIsDir = True
                         Exit For
                     End If
@@ -903,10 +904,9 @@ Public Class clsBasp21FtpRequest : Implements IDisposable
                 Dim strNum As String = String.Empty
                 If (Information.IsArray(strSizeArray)) Then
                     strNum = strSizeArray(1).ToString().Trim()
-                    ' CInt limits sizes to 2,147,483,647. A larger size throws, is caught, and
-                    ' an empty string is returned. The result uses the current culture's group
-                    ' separator, for example "1,234,567".
-                    strSize = Format(CInt(strNum), "#,##0")
+                    ' CLng also takes sizes over 2 GB. The result uses the current culture's
+                    ' group separator, for example "1,234,567".
+                    strSize = Format(CLng(strNum), "#,##0")
                 End If
             End If
         Catch ex As Exception

@@ -107,8 +107,10 @@ Public Class clsFtp
                         ' Detail lines in Unix style start with "d" for directories; other
                         ' listing formats yield no entries.
                         If (targetLine.StartsWith("d")) Then
-                            ' The name is the text after the last space in the detail line.
-                            Parent = targetLine.Substring(targetLine.LastIndexOf(" ") + 1)
+                            ' The name is the rest of the detail line after its eight fields
+                            ' (type and rights, links, owner, group, size, month, day, time), so
+                            ' a name with spaces stays whole.
+                            Parent = targetLine.Substring(RegularExpressions.Regex.Match(targetLine, "^(\S+\s+){8}").Length)
                             For i = 0 To UBound(arrStr)
                                 If Parent.Equals(arrStr(i)) Then
                                     blOk = False
@@ -412,9 +414,9 @@ Public Class clsFtp
             Do
                 strName = sr.ReadLine
                 If Not strName Is Nothing Then
-                    ' This is a substring test, so a directory line merely containing the name
-                    ' also counts; checking "doc" matches a directory "docs".
-                    If (InStr(strName, strFileName) > 0) Then
+                    ' Only the name field after the eight detail fields is compared, so checking
+                    ' "doc" does not match a directory "docs".
+                    If strName.Substring(RegularExpressions.Regex.Match(strName, "^(\S+\s+){8}").Length).Equals(strFileName) Then
                         If (strName.StartsWith("d")) Then
                             returnVal = True
                             Exit Do

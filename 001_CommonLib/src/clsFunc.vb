@@ -207,6 +207,7 @@ Public Class clsFunc
 
             fi = New System.IO.FileInfo(filename)
             fi.MoveTo(Path.Combine(fi.DirectoryName, OldFileName))
+            returnVal = True
 
         Catch ex As Exception
             returnVal = False

@@ -396,9 +396,9 @@ Public Class frmFileSearch
             dbPath = f._Ds.dtConfig.Rows(0)(f._Ds.dtConfig.colFtpDefPathColumn).ToString()
             strPath = String.Empty
 
-            ' Both sides are upper-cased so the match ignores case. The typed text is used as a
-            ' Like pattern, so ?, # and [ in it act as pattern characters.
-            strSearchString = "*" & Me.txtFileName.Text.Trim.ToUpper & "*"
+            ' Both sides are upper-cased so the match ignores case. ?, # and [ in the typed text
+            ' are bracketed, so they match themselves in the Like pattern.
+            strSearchString = "*" & System.Text.RegularExpressions.Regex.Replace(Me.txtFileName.Text.Trim.ToUpper, "[\[?#]", "[$0]") & "*"
 
             For Each list As String In lists
 
@@ -410,9 +410,9 @@ Public Class frmFileSearch
                 If dbPath = "" Then
                     strFullPath = FileName
                 Else
-                    ' Replace removes every occurrence of the base path. Example: base "/data" and
-                    ' "/data/a/x.txt" give "/a/x.txt", shown in the path column as "/a".
-                    strFullPath = FileName.Replace(dbPath, "")
+                    ' The leading base path is cut off. Example: base "/data" and "/data/a/x.txt"
+                    ' give "/a/x.txt", shown in the path column as "/a".
+                    strFullPath = FileName.Substring(dbPath.Length)
                 End If
                 'ファイルパスが履歴中か判定
                 If f.IsRireki(strFullPath, strPath) Then
@@ -462,10 +462,10 @@ Public Class frmFileSearch
             strNas = f._Ds.dtConfig.Rows(0)(f._Ds.dtConfig.colFtpDefFilePathColumn).ToString()
 
             CutRow = dgvList.SelectedRows(0)
-            ' The grid row index is used as the DataTable row index, so grid rows must stay in
-            ' table order.
-            selectFile = _dt.Rows(CutRow.Index)("ファイル名").ToString()
-            selectPath = strBasePath & _dt.Rows(CutRow.Index)("パス").ToString.Replace("/" & selectFile, "")
+            ' The table row is taken from the grid row it is bound to, so a sorted grid still
+            ' opens the chosen file. The path column holds the folder only.
+            selectFile = CType(CutRow.DataBoundItem, DataRowView).Row("ファイル名").ToString()
+            selectPath = strBasePath & CType(CutRow.DataBoundItem, DataRowView).Row("パス").ToString
             lists = selectPath.Split(sPath)
 
             ' The path is expected to start with "/", so lists(0) is empty and lists(1) is the
@@ -521,11 +521,12 @@ Public Class frmFileSearch
             End If
 
             f.Text = "ＴＤ履歴くん  " & f.SelectedDir()
-            Me.Cursor = System.Windows.Forms.Cursors.Default
-            frmMain.ControlControl(True)
 
         Catch ex As Exception
             Throw
+        Finally
+            Me.Cursor = System.Windows.Forms.Cursors.Default
+            frmMain.ControlControl(True)
         End Try
 
     End Sub

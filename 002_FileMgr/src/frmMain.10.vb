@@ -177,7 +177,7 @@ FUNCTION_END:
     ''' <summary>
     ''' Offers the update page when the published stamp is ahead of the running version. Any failure
     ''' is swallowed, so a missing network only skips the check. Such failures include a download
-    ''' error or a stamp with fewer than four dot-separated parts.
+    ''' error or a stamp that is not a dotted version number.
     ''' </summary>
     Private Sub VersionCheck()
         '2010.10.07!!
@@ -199,11 +199,8 @@ FUNCTION_END:
             Dim currentVersionStr As String = My.Application.Info.Version.ToString
             currentVersion = currentVersionStr.Split(".")
 
-            If (currentVersionFromFTP(0) > currentVersion(0)) Or _
-               (currentVersionFromFTP(1) > currentVersion(1)) Or _
-               (currentVersionFromFTP(2) > currentVersion(2)) Or _
-               (currentVersionFromFTP(3) > currentVersion(3)) _
-            Then
+            ' The parts are compared as numbers, the major part first.
+            If New Version(currentVersionFromFTPStr.Trim) > New Version(currentVersionStr) Then
                 ' Only OK opens the update page, in the default browser.
                 If clsFunc.ShowMessage("Q17", MsgBoxStyle.OkCancel, "") = MsgBoxResult.Ok Then
                     Dim str As String = "http://www.rireki-update.example/products/tdrireki/update_info.html"
@@ -248,7 +245,7 @@ FUNCTION_END:
                 If (interror > 2) Then
                     Exit While
                 End If
-                objFtp = New clsBasp21FtpRequest
+                ' The caller's object connects again, so the caller holds the connection.
             End While
 
             If (interror > 2) Then

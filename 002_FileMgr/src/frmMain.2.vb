@@ -97,6 +97,7 @@ Partial Public Class frmMain
                     ' are re-enabled.
                     If LicenseCheck(ftp) = False Then
                         Call ShowMessage("E39", MsgBoxStyle.Exclamation, "")
+                        Me.ResumeLayout(False)
                         Return
                     End If
 
@@ -114,7 +115,7 @@ Partial Public Class frmMain
                     ' Stores the folder without its leading slash, e.g. "/docs/a" becomes
                     ' "docs/a". The upload and folder code add the "/" back when they build server
                     ' paths.
-                    If SelectedDir().Substring(0, 1) = "/" Then
+                    If SelectedDir().StartsWith("/") Then
                         _SelectNodeFile = SelectedDir().Substring(1)
                     Else
                         _SelectNodeFile = SelectedDir()
@@ -135,10 +136,11 @@ Partial Public Class frmMain
 
             Else
 
-                Dim ftp As New clsBasp21FtpRequest
+                Using ftp As New clsBasp21FtpRequest
 
-                Call InitFormLoad(ftp, False)
+                    Call InitFormLoad(ftp, False)
 
+                End Using
             End If
 
             Application.DoEvents()
@@ -146,8 +148,9 @@ Partial Public Class frmMain
             Me.ResumeLayout(False)
 
         Catch ex As Exception
-            Dim ftp As New clsBasp21FtpRequest
-            Call InitFormLoad(ftp, False)
+            Using ftp As New clsBasp21FtpRequest
+                Call InitFormLoad(ftp, False)
+            End Using
             Application.DoEvents()
 
             Me.ResumeLayout(False)

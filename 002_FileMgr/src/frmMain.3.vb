@@ -96,10 +96,10 @@ Partial Public Class frmMain
                 If strFtpStartPath = "" Then
                     strLocalDirPath = Me.SelectedDir()  '選択されているフォルダ名
                 Else
-                    ' Strips the FTP start path so the folder matches the paths stored in the
-                    ' management list. For example, start "/share" and "/share/docs" give "/docs".
-                    ' Replace removes every occurrence, not just the leading one.
-                    strLocalDirPath = Me.SelectedDir().Replace(strFtpStartPath, "")  '選択されているフォルダ名
+                    ' The tree path is already relative to the FTP start path, as the paths
+                    ' stored in the management list are. For example, start "/share" and node
+                    ' "docs" give "/docs".
+                    strLocalDirPath = Me.SelectedDir()  '選択されているフォルダ名
                 End If
                 '選択されている行の拡張子を取得
 
@@ -179,18 +179,14 @@ Partial Public Class frmMain
                 With Me._Ds.dtManage
 
                     ' Single quotes are doubled because the name is placed inside a quoted
-                    ' DataTable filter expression. The value is already doubled when used in the
-                    ' second Like below, so it is not escaped again there.
+                    ' DataTable filter expression.
                     strLocalFileName = strLocalFileName.Replace("'", "''")
 
-                    ' The first Like limits rows to the selected folder. The second matches the
-                    ' base name anywhere in the path, so history copies are included. For example,
-                    ' folder "/docs" and "report.txt" give "Like '/docs%' AND Like '%report%'",
-                    ' which matches "/docs/report_2.txt".
-                    selectrow = _Ds.dtManage.Select(.colFilePathColumn.ColumnName & _
-                                                    " Like '" & strLocalDirPath.Replace("'", "''") & _
-                                                    "%' AND " & .colFilePathColumn.ColumnName & _
-                                                    " Like '%" & strLocalFileName.Replace("." & strTypeExtension, "") & "%'")
+                    ' The selected file's row gives its management code, and every row with that
+                    ' code is taken: the file and its history copies. For example "/docs/report.txt"
+                    ' brings "/docs/report_001.txt" but not "/docs/myreport.txt".
+                    selectrow = _Ds.dtManage.Select(.colFilePathColumn.ColumnName & " = '" & strLocalDirPath.Replace("'", "''") & "/" & strLocalFileName & "'")
+                    If selectrow.Length > 0 Then selectrow = _Ds.dtManage.Select(.colManagementCodeColumn.ColumnName & " = " & selectrow(0).Item(.colManagementCodeColumn).ToString)
 
                     'レコードが存在する場合
                     If selectrow.Length > 0 Then
@@ -308,6 +304,8 @@ Partial Public Class frmMain
                 '管理ファイルのアップロード
                 If Not clsFTP.ExecUpLoad(strFtpKanriFilePath, strManageFilePath) Then
                     File.Delete(strManageFilePath)
+                    'ロックファイルの削除
+                    clsManage.RemoveLockFile(clsFTP, strFtpKanriFilePath)
                     'FTPの切断
                     clsFTP.Disconnect()
                     Throw New Exception(clsFTP.Reply)
@@ -401,7 +399,7 @@ Partial Public Class frmMain
                 If strFtpStartPath = "" Then
                     strLocalDirPath = Me.SelectedDir()	    '選択されているフォルダ名
                 Else
-                    strLocalDirPath = Me.SelectedDir().Replace(strFtpStartPath, "")	    '選択されているフォルダ名
+                    strLocalDirPath = Me.SelectedDir()	    '選択されているフォルダ名
                 End If
                 strLocalExtension = String.Empty
 
@@ -458,8 +456,8 @@ Partial Public Class frmMain
                 End Try
 
                 ' A new name with a different extension needs Q11 confirmation. A name without a
-                ' "." gets the original extension appended: "summary" becomes "summary.txt", or
-                ' "summary." when the original had no extension.
+                ' "." gets the original extension appended: "summary" becomes "summary.txt", and
+                ' stays "summary" when the original had no extension.
                 If InStrRev(strAfterName, ".") <> 0 Then
                     If Not strAfterName.Substring(strAfterName.LastIndexOf(".") + 1).Equals(strLocalExtension) Then
                         '続けてよいかのチェック
@@ -468,7 +466,7 @@ Partial Public Class frmMain
                         End If
                     End If
                 Else
-                    strAfterName = strAfterName & "." & strLocalExtension
+                    If strLocalExtension <> "" Then strAfterName = strAfterName & "." & strLocalExtension
                 End If
 
                 ' Compared after the extension is appended, so typing "report" for "report.txt"
@@ -574,14 +572,10 @@ Partial Public Class frmMain
 
                         strLocalFileName = strLocalFileName.Replace("'", "''")
 
-                        ' Same filter as in Delete, plus a third Like that also requires the
-                        ' original extension somewhere in the path.
-                        selectrow = _Ds.dtManage.Select(.colFilePathColumn.ColumnName & _
-                                                        " Like '" & strLocalDirPath.Replace("'", "''") & _
-                                                        "%' AND " & .colFilePathColumn.ColumnName & _
-                                                        " Like '%" & strLocalFileName.Replace("." & strLocalExtension, "") & _
-                                                        "%' AND " & .colFilePathColumn.ColumnName & _
-                                                        " Like '%." & strLocalExtension & "%'")
+                        ' Same selection as in Delete: the file and the history copies that share
+                        ' its management code.
+                        selectrow = _Ds.dtManage.Select(.colFilePathColumn.ColumnName & " = '" & strLocalDirPath.Replace("'", "''") & "/" & strLocalFileName & "'")
+                        If selectrow.Length > 0 Then selectrow = _Ds.dtManage.Select(.colManagementCodeColumn.ColumnName & " = " & selectrow(0).Item(.colManagementCodeColumn).ToString)
 
                         ' Restores the single quotes doubled for the Select filter, because
                         ' strLocalFileName is used again as a real server path in RenameFile
@@ -600,53 +594,61 @@ Partial Public Class frmMain
                             ReDim strArgumentPathAfter(selectrow.Length - 1)
 
                             '履歴等レコードが存在する場合
-                            For Each workrow As Ds.dtManageRow In selectrow
-                                '既存あり
-                                strName = workrow.Item(.colFilePathColumn).ToString
-                                ' The dataset holds paths without the FTP start path. The start
-                                ' path is prefixed only for the server calls.
-                                strArgumentPathBefore(intCnt) = strFtpDefaultPath & strName
+                            ' A name that cannot be built releases the server lock before the
+                            ' error goes on to the outer Catch.
+                            Try
+                                For Each workrow As Ds.dtManageRow In selectrow
+                                    '既存あり
+                                    strName = workrow.Item(.colFilePathColumn).ToString
+                                    ' The dataset holds paths without the FTP start path. The start
+                                    ' path is prefixed only for the server calls.
+                                    strArgumentPathBefore(intCnt) = strFtpDefaultPath & strName
 
-                                strResultFlName = String.Empty
-                                '履歴を持っていない場合
-                                If workrow.Item(.colHistoryCodeColumn).ToString.Equals("0") Then
-                                    ' A row without history code keeps only its directory part.
-                                    ' For example "/docs/report.txt" renamed to "summary.txt"
-                                    ' becomes "/docs/summary.txt".
-                                    strResultFlName = strName.Substring(0, strName.LastIndexOf("/") + 1) & _
-                                                      strAfterName
-                                Else
-                                    ' A row with history keeps its directory and its "_" suffix
-                                    ' and takes the new base name and extension. For example
-                                    ' "/docs/report_3.txt" renamed to "summary.txt" becomes
-                                    ' "/docs/summary_3.txt". The stored name must contain "_"
-                                    ' before its last "."; otherwise Substring throws and the
-                                    ' outer Catch shows E99.
-                                    strResultFlName = strName.Substring(0, strName.LastIndexOf("/") + 1) & _
-                                                      strAfterName.Substring(0, strAfterName.LastIndexOf(".")) & _
-                                                      strName.Substring(strName.LastIndexOf("_"), strName.LastIndexOf(".") - strName.LastIndexOf("_")) & _
-                                                      strAfterName.Substring(strAfterName.LastIndexOf("."))
-                                End If
+                                    strResultFlName = String.Empty
+                                    '履歴を持っていない場合
+                                    If workrow.Item(.colHistoryCodeColumn).ToString.Equals("0") Then
+                                        ' A row without history code keeps only its directory part.
+                                        ' For example "/docs/report.txt" renamed to "summary.txt"
+                                        ' becomes "/docs/summary.txt".
+                                        strResultFlName = strName.Substring(0, strName.LastIndexOf("/") + 1) & _
+                                                          strAfterName
+                                    Else
+                                        ' A row with history keeps its directory and its "_" suffix
+                                        ' and takes the new base name and extension. For example
+                                        ' "/docs/report_3.txt" renamed to "summary.txt" becomes
+                                        ' "/docs/summary_3.txt". The stored name must contain "_"
+                                        ' before its last "."; otherwise Substring throws, the lock
+                                        ' is released and the outer Catch shows E99.
+                                        strResultFlName = strName.Substring(0, strName.LastIndexOf("/") + 1) & _
+                                                          strAfterName.Substring(0, strAfterName.LastIndexOf(".")) & _
+                                                          strName.Substring(strName.LastIndexOf("_"), strName.LastIndexOf(".") - strName.LastIndexOf("_")) & _
+                                                          strAfterName.Substring(strAfterName.LastIndexOf("."))
+                                    End If
 
-                                strArgumentPathAfter(intCnt) = strFtpDefaultPath & strResultFlName
+                                    strArgumentPathAfter(intCnt) = strFtpDefaultPath & strResultFlName
 
-                                'データの更新
-                                nRow = CType(.Rows.Find(workrow.Item(.colFilePathColumn).ToString), Ds.dtManageRow)
-                                datRow = .NewdtManageRow
-                                datRow.Item(.colManagementCodeColumn) = nRow.Item(.colManagementCodeColumn)
-                                datRow.Item(.colHistoryCodeColumn) = nRow.Item(.colHistoryCodeColumn)
-                                datRow.Item(.colLockFlagColumn) = nRow.Item(.colLockFlagColumn)
-                                datRow.Item(.colFilePathColumn) = strResultFlName
-                                datRow.Item(.colLockUserNameColumn) = nRow.Item(.colLockUserNameColumn)
-                                datRow.Item(.colCheckOutDateColumn) = nRow.Item(.colCheckOutDateColumn)
-                                datRow.Item(.colCommentColumn) = nRow.Item(.colCommentColumn)
-                                datRow.Item(.colUpdateUserNameColumn) = nRow.Item(.colUpdateUserNameColumn)
+                                    'データの更新
+                                    nRow = CType(.Rows.Find(workrow.Item(.colFilePathColumn).ToString), Ds.dtManageRow)
+                                    datRow = .NewdtManageRow
+                                    datRow.Item(.colManagementCodeColumn) = nRow.Item(.colManagementCodeColumn)
+                                    datRow.Item(.colHistoryCodeColumn) = nRow.Item(.colHistoryCodeColumn)
+                                    datRow.Item(.colLockFlagColumn) = nRow.Item(.colLockFlagColumn)
+                                    datRow.Item(.colFilePathColumn) = strResultFlName
+                                    datRow.Item(.colLockUserNameColumn) = nRow.Item(.colLockUserNameColumn)
+                                    datRow.Item(.colCheckOutDateColumn) = nRow.Item(.colCheckOutDateColumn)
+                                    datRow.Item(.colCommentColumn) = nRow.Item(.colCommentColumn)
+                                    datRow.Item(.colUpdateUserNameColumn) = nRow.Item(.colUpdateUserNameColumn)
 
-                                .Rows.Remove(nRow)
-                                .Rows.Add(datRow)
-                                datRow = Nothing
-                                intCnt += 1
-                            Next
+                                    .Rows.Remove(nRow)
+                                    .Rows.Add(datRow)
+                                    datRow = Nothing
+                                    intCnt += 1
+                                Next
+                            Catch ex As Exception
+                                clsManage.RemoveLockFile(clsFTP, strFtpKanriFilePath)
+                                clsFTP.Disconnect()
+                                Throw
+                            End Try
 
                         Else
 
@@ -711,6 +713,8 @@ Partial Public Class frmMain
                     '管理ファイルのアップロード
                     If Not clsFTP.ExecUpLoad(strFtpKanriFilePath, strManageFilePath) Then
                         File.Delete(strManageFilePath)
+                        'ロックファイルの削除
+                        clsManage.RemoveLockFile(clsFTP, strFtpKanriFilePath)
                         'FTPの切断
                         clsFTP.Disconnect()
                         Throw New Exception(clsFTP.Reply)

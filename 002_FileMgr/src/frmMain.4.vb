@@ -136,8 +136,8 @@ Partial Public Class frmMain
                 ' thread.
                 Me.Refresh()
 
-                '再表示用に選択ファイルの位置を保持しておく
-                Dim index As Integer = Me.lvFileView.SelectedItems(0).Index
+                '再表示用に選択ファイルの名前を保持しておく
+                Dim strSelectName As String = Me.lvFileView.SelectedItems(0).SubItems(1).Text
 
                 ' The table is cleared first so rows no longer on the server do not survive the
                 ' reload.
@@ -154,9 +154,15 @@ Partial Public Class frmMain
 
                 Dim constLockUserName As String = String.Empty
                 Dim selectedFileName As String = String.Empty
+                ' The refreshed list may have gained or lost rows, so the file is found again by
+                ' its name.
+                Dim index As Integer = -1
+                For Each item As ListViewItem In Me.lvFileView.Items
+                    If item.SubItems(1).Text = strSelectName Then index = item.Index
+                Next
                 With Me.lvFileView
-                    ' The lock user is taken from the refreshed list at the saved index, not from
-                    ' the value checked before the refresh, which may be stale.
+                    ' The lock user is taken from the refreshed list, not from the value checked
+                    ' before the refresh, which may be stale.
                     constLockUserName = .Items(index).SubItems(4).Text
                     selectedFileName = .Items(index).SubItems(1).Text
                 End With

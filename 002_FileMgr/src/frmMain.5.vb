@@ -82,6 +82,7 @@ Partial Public Class frmMain
                     ' Or evaluates both tests, so an empty file name makes Substring throw and
                     ' ends in E99.
                     Call clsFunc.ShowMessage("E40", vbCritical, xFileName)
+                    Call clsFunc.CheckInFileRenameRollBack(.SelectedItems(0).SubItems(1).Text, strLocalDirectory)
                     Exit Sub
                 End If
 
@@ -91,6 +92,7 @@ Partial Public Class frmMain
                 ' characters stops before any FTP work starts.
                 If strUploadFile.Length > 255 Then
                     Call clsFunc.ShowMessage("E42", vbCritical, strUploadFile)
+                    Call clsFunc.CheckInFileRenameRollBack(.SelectedItems(0).SubItems(1).Text, strLocalDirectory)
                     Exit Sub
                 End If
 
@@ -196,6 +198,7 @@ Partial Public Class frmMain
                     Dim frmCheckIn As New frmCheckIn
                     If frmCheckIn.ShowDialog() = DialogResult.Cancel Then
                         '処理中断
+                        frmCheckIn.Dispose()
                         Exit Sub
                     Else
                         Dim strTmpComment As String = String.Empty
@@ -657,9 +660,9 @@ Partial Public Class frmMain
                 End With
 
                 Dim xFile As String = String.Empty
-                ' Any lock file found is removed, and the dataset is then reloaded from the server
-                ' copy.
-                If clsManage.IsExistLockFile(Ftp, strManageFilePath, strLocalFile, xFile) Then
+                ' A lock file holding this user's name is removed; another user's lock stays. The
+                ' dataset is then reloaded from the server copy.
+                If clsManage.IsExistLockFile(Ftp, strManageFilePath, strLocalFile, xFile) AndAlso xFile.Trim().Equals(_Ds.dtConfig.Rows(0)(_Ds.dtConfig.colUserNameColumn.ColumnName).ToString) Then
                     Call clsManage.RemoveLockFile(Ftp, strManageFilePath)
                 End If
                 _Ds.dtManage.Clear()
@@ -760,7 +763,8 @@ Partial Public Class frmMain
             Extensions = Extension.Split(";")
 
             '更新するファイルのファイルパス
-            xUpdateFile = lvFileView.Items(lvFileView.SelectedItems(0).Index).SubItems(1).Text.ToString
+            ' The name comes from the list that has focus, the history list or the file list.
+            xUpdateFile = If(lvRirekiFileView.Focused, lvRirekiFileView, lvFileView).SelectedItems(0).SubItems(1).Text.ToString
 
             ' Extensions come from the configuration with dots removed, e.g. ".xls;.doc" gives xls
             ' and doc. A trailing ";" yields an empty entry, which the check skips. The test

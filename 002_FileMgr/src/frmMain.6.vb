@@ -624,6 +624,7 @@ Partial Public Class frmMain
             End If
 
         Catch ex As Exception
+            ResumeLayout(False)
             ShowMessage("E99", MsgBoxStyle.Exclamation, ex.Message)
 
         Finally
@@ -858,7 +859,7 @@ Partial Public Class frmMain
             If _inheritPath = "" Then
                 _beforePath = _distPath
             Else
-                _beforePath = _distPath.Replace(_inheritPath, "")
+                _beforePath = _distPath.Substring(_inheritPath.Length)
             End If
 
             'アップロードしますか
@@ -917,6 +918,7 @@ Partial Public Class frmMain
                         _Ftp.Disconnect()
                         Exit Sub
                     End If
+                    _frmArrayShow.Dispose()
 
                     ' Conflicting entries are blanked rather than removed, so the loop below skips
                     ' them by checking for an empty string.

@@ -182,7 +182,7 @@ Partial Public Class frmMain
             If ftpDefPath = "" Then
                 fullDDPath = DirPath
             Else
-                fullDDPath = DirPath.Replace(ftpDefPath, "")
+                fullDDPath = DirPath.Substring(ftpDefPath.Length)
             End If
 
             If fullDDPath.Substring(0, 1) <> "/" Then
@@ -279,6 +279,7 @@ Partial Public Class frmMain
 
                         Exit Sub
                     Else
+                        frmNotUp.Dispose()
                         ' Blanks the entries that already exist so the upload loop skips them.
                         ' String.Equals needs arrFileList to hold the same path strings as
                         ' ddPaths, compared case-sensitively.
@@ -626,9 +627,9 @@ Partial Public Class frmMain
                 dr.Item(.colExtensionColumn) = GetConfig("EXTENSION_INFO", "EXTENSION", IniPath)  ' 拡張子
 
                 ' データセットに登録
+                ' The row is accepted only after the checks below, so RejectChanges takes an
+                ' incomplete row out again.
                 .Rows.Add(dr)
-
-                .AcceptChanges()
 
                 ' 必須項目が入力されているかのチェック
                 ' FTPサーバー名
@@ -652,6 +653,8 @@ Partial Public Class frmMain
                     _Ds.dtConfig.RejectChanges()
                     ShowMessage("E11", MsgBoxStyle.Exclamation, "システム設定画面で入力を行ってください")
                 End If
+
+                .AcceptChanges()
             End With
         Catch ex As Exception
             _Ds.dtConfig.RejectChanges()

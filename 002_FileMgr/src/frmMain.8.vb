@@ -316,7 +316,7 @@ Partial Public Class frmMain
 
                 ' Stores the selected folder without its leading slash; for example "/docs"
                 ' becomes "docs".
-                If SelectedDir().Substring(0, 1) = "/" Then
+                If SelectedDir().StartsWith("/") Then
                     Me._SelectNodeFile = SelectedDir().Substring(1)
                 Else
                     Me._SelectNodeFile = SelectedDir()
@@ -329,9 +329,12 @@ Partial Public Class frmMain
 
             '----- 描画再開
             Call Me.ResumeLayout(False)
+
+            Call Me.ProcessInfoSet("最新情報に更新しました。")
         Catch ex As Exception
             ' The Finally block runs on this path as well, so the controls are re-enabled even
             ' when the refresh fails.
+            Call Me.ResumeLayout(False)
             Throw New Exception("最新情報取得中にエラーが発生しました。" & vbCrLf & ex.Message)
         Finally
             '----- マウス・・・
@@ -339,8 +342,6 @@ Partial Public Class frmMain
 
             '----- 画面のコントロール制御
             Call Me.ControlControl(True)
-
-            Call Me.ProcessInfoSet("最新情報に更新しました。")
         End Try
     End Sub
 
@@ -352,13 +353,15 @@ Partial Public Class frmMain
             Dim LocalFile As String = clsFunc.GetRegistry() & "\Temp\ManagementFile.csv"
 
             Try
-                ' Any failure here, not only a missing file, is treated as "no management file"
-                ' and leads to the create prompt.
+                ' A failure here leads to the create prompt only when the file is not on the
+                ' server; a file that is there but could not be read is not replaced, and the
+                ' error is rethrown.
                 dt = clsManage.GetManagementFile(objFtp, FtpFilePath, LocalFile)
 
             Catch ex As Exception
                 '----- 管理ファイルが存在しない場合
                 ex = Nothing
+                If objFtp.GetDirListForExist(_Ds.dtConfig.Rows(0).Item(_Ds.dtConfig.colFtpDefFilePathColumn).ToString(), "ManagementFile.csv") Then Throw
                 ' Cancel shows S04 and ends the refresh by rethrowing the original error.
                 If clsFunc.ShowMessage("Q16", MsgBoxStyle.OkCancel, "") = MsgBoxResult.Cancel Then
                     Call clsFunc.ShowMessage("S04", MsgBoxStyle.OkOnly, "")

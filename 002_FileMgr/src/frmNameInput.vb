@@ -177,6 +177,8 @@ Public Class frmNameInput
             ' 返戻値への設定
             ' 入力値とデフォルト値が同じなら、そのまま返却
             If txtInputName.Text = _defName Then
+                ReturnName = txtInputName.Text
+                Me.DialogResult = Windows.Forms.DialogResult.OK
                 Exit Sub
             End If
 

@@ -185,9 +185,9 @@ Public Class frmSysConfig
                 .AcceptChanges()
                 '過去の設定を削除する
                 If 0 < .Rows.Count Then
-                    ' Only one config row is kept: the old one is removed and a fresh row is built
-                    ' from the controls.
-                    .Rows().RemoveAt(0)
+                    ' Only one config row is kept: the old one is deleted and a fresh row is built
+                    ' from the controls. RejectChanges in the Catch brings the old one back.
+                    .Rows(0).Delete()
                 End If
                 'レコードを追加にする
                 Dim Row As DataRow = .NewRow
@@ -231,7 +231,7 @@ Public Class frmSysConfig
 
 
                 ' Adding and then accepting leaves the new row Unchanged, so a later RejectChanges
-                ' does not drop it.
+                ' does not drop it; the deleted old row goes for good here.
                 .Rows.Add(Row)
                 '変更をコミットする
                 .AcceptChanges()
@@ -341,7 +341,7 @@ Public Class frmSysConfig
             End If
 
             'パッシブFTP
-            If Not clsFunc.SetConfig(Int(chkPasv.Checked).ToString, "FTP_INFO", "FTP_PASV_MODE", FilePath) Then _
+            If Not clsFunc.SetConfig(If(chkPasv.Checked, "1", "0"), "FTP_INFO", "FTP_PASV_MODE", FilePath) Then _
                 Throw New Exception("パッシブFTP")
 
             'タイムゾーン

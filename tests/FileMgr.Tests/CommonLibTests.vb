@@ -48,6 +48,40 @@ Public Class CommonLibTests
     End Sub
 
     <Test>
+    Public Sub GetDir_LongListOfFiles_GivesNamesWithStampAndSize_AFileBesideALongerFolderNameIsAFile()
+        _ftp.CreateDir(_folder & "/docs")
+        TestEnv.PutText(_ftp, _folder, "doc", "abc")
+        Dim entries() As String = _ftp.GetDir(clsBasp21FtpRequest.LISTTYPE.LT_DIR, _folder, True, "", 12).Split(ControlChars.Tab)
+        Assert.That(entries(0), [Is].EqualTo("docs"))
+        Assert.That(entries(1), Does.Match("^doc\\\d{4}/\d\d/\d\d \d\d:\d\d:\d\d\\3$"))
+    End Sub
+
+    <Test>
+    Public Sub FtpWebRequestWrapper_KeepsFolderNamesWithSpaces_AndStampsAFileBesideALongerFolderName()
+        _ftp.CreateDir(_folder & "/sub folder")
+        _ftp.CreateDir(_folder & "/docs")
+        TestEnv.PutText(_ftp, _folder, "doc", "abc")
+        Dim cre As New Net.NetworkCredential(TestEnv.FtpUser, TestEnv.FtpPassword)
+        Dim uri As String = "ftp://" & TestEnv.FtpAddr & _folder & "/"
+        Using dialogs As New Dialogs
+            Assert.That(New clsFtp(uri, cre, True).GetDirList(False).Split(ControlChars.Tab), [Is].EquivalentTo({"sub folder", "docs"}))
+            Dim entries() As String = New clsFtp(uri, cre, True).GetDirList(True).Split(ControlChars.Tab)
+            Assert.That(entries, Does.Contain("docs").And.Contain("sub folder"))
+            Assert.That(entries, Has.Some.Match("^doc\\."))
+            Assert.That(dialogs.Messages, [Is].Empty)
+        End Using
+    End Sub
+
+    <Test>
+    Public Sub CheckInRollBack_GivesTheWorkingCopyItsNameBack_AndSaysWhetherItDid()
+        Directory.CreateDirectory(TestEnv.InstallRoot & "/Temp/20261215100000")
+        File.WriteAllText(TestEnv.InstallRoot & "/Temp/20261215100000/__re__a.txt", "edited")
+        Assert.That(clsFunc.CheckInFileRenameRollBack("a.txt", "20261215100000"), [Is].True)
+        Assert.That(File.ReadAllText(TestEnv.InstallRoot & "/Temp/20261215100000/a.txt"), [Is].EqualTo("edited"))
+        Assert.That(clsFunc.CheckInFileRenameRollBack("a.txt", "20261215100000"), [Is].False)
+    End Sub
+
+    <Test>
     Public Sub Transfers_UploadDownloadRenameRemove_AndFolders()
         TestEnv.PutText(_ftp, _folder, "元.txt", "内容")
         Assert.That(TestEnv.GetText(_ftp, _folder & "/元.txt"), [Is].EqualTo("内容"))

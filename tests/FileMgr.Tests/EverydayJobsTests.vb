@@ -45,6 +45,7 @@ Public Class EverydayJobsTests
             main.Dialogs.Reply(DialogResult.Cancel)
             main.Click(main.Form.tsbFile_Refresh)
             Assert.That(main.Dialogs.Showed("S04") AndAlso main.Dialogs.Showed("E99"), [Is].True)
+            Assert.That(main.Form.tssProcessInfo.Text, [Is].Not.EqualTo("最新情報に更新しました。"))
             Using ftp As clsBasp21FtpRequest = TestEnv.Connect()
                 Assert.That(ftp.GetDirListForExist(main.Root, "ManagementFile.csv"), [Is].False)
             End Using
@@ -138,6 +139,18 @@ Public Class EverydayJobsTests
         Using main As New MainWindow(setup:=AddressOf History)
             main.Click(main.Form.tsmSousa_Search)
             Dim search As FileMgr.frmFileSearch = Application.OpenForms.OfType(Of FileMgr.frmFileSearch)().Single()
+            search.txtFileName.Text = "."
+            search.btnSearch.PerformClick()
+            Application.DoEvents()
+            search.dgvList.Sort(search.dgvList.Columns(0), System.ComponentModel.ListSortDirection.Descending)
+            search.dgvList.Rows(0).Selected = True
+            search.btnSelect.PerformClick()
+            Assert.That(main.Form.lvFileView.SelectedItems(0).SubItems(1).Text, [Is].EqualTo("rep.txt"))
+            search.dgvList.ClearSelection()
+            search.btnSelect.PerformClick()
+            Assert.That(main.Dialogs.Showed("E99") AndAlso main.Form.msMenuBar.Enabled AndAlso main.Form.lvFileView.Enabled, [Is].True)
+            main.Dialogs.Messages.Clear()
+
             search.txtFileName.Text = "B."
             search.btnSearch.PerformClick()
             Application.DoEvents()
@@ -179,21 +192,60 @@ Public Class EverydayJobsTests
 
     <Test>
     Public Sub Rename_RenamesTheFileAndItsHistoryOnTheServerAndInTheManagementFile()
-        Using main As New MainWindow(setup:=AddressOf History)
+        Using main As New MainWindow(setup:=Sub(ftp, root)
+                                                 History(ftp, root)
+                                                 TestEnv.PutText(ftp, root, "myrep.txt", "m")
+                                                 TestEnv.PutManagement(ftp, root, "1|0|0|/root/rep.txt||||yamada", "1|1|0|/root/rep_001.txt|||初版|suzuki", "1|2|0|/root/rep_002.txt|||修正|yamada", "2|0|0|/root/myrep.txt||||yamada")
+                                             End Sub)
             Assert.That(Rename(main, "rep.txt", "報告.txt"), [Is].True)
             Assert.That(main.Dialogs.Messages.Last(), [Is].EqualTo(MyConst.MsAcc.S01))
             Using ftp As clsBasp21FtpRequest = TestEnv.Connect()
                 Dim listing As String = ftp.GetDir(clsBasp21FtpRequest.LISTTYPE.LT_FILE, main.Root, True, "", 12)
                 Dim names As IEnumerable(Of String) = listing.Split(ControlChars.Tab).Select(Function(e) e.Split("\"c)(0))
-                Assert.That(names, [Is].EquivalentTo({"sub", "a.txt", "報告.txt", "報告_001.txt", "報告_002.txt"}))
+                Assert.That(names, [Is].EquivalentTo({"sub", "a.txt", "myrep.txt", "報告.txt", "報告_001.txt", "報告_002.txt"}))
                 Dim manage As DataTable = clsManage.GetManagementFile(ftp, main.Root & "/ManagementFile.csv", TestEnv.InstallRoot & "\Temp\check.csv")
-                Assert.That(manage.Rows.Cast(Of DataRow)().Select(Function(r) r("colFilePath")), [Is].EquivalentTo({"/root/報告.txt", "/root/報告_001.txt", "/root/報告_002.txt"}))
+                Assert.That(manage.Rows.Cast(Of DataRow)().Select(Function(r) r("colFilePath")), [Is].EquivalentTo({"/root/報告.txt", "/root/報告_001.txt", "/root/報告_002.txt", "/root/myrep.txt"}))
                 Assert.That(ftp.GetDirListForExist(main.Root, "ManagementFileLock.txt"), [Is].False)
             End Using
-            Assert.That(main.Rows().Select(Function(r) r.Split("|"c)(1)), [Is].EqualTo({"sub", "a.txt", "報告.txt"}))
+            Assert.That(main.Rows().Select(Function(r) r.Split("|"c)(1)), [Is].EqualTo({"sub", "a.txt", "myrep.txt", "報告.txt"}))
 
             Assert.That(Rename(main, "a.txt", "c.txt"), [Is].True)
-            Assert.That(main.Rows().Select(Function(r) r.Split("|"c)(1)), [Is].EqualTo({"sub", "c.txt", "報告.txt"}))
+            Assert.That(main.Rows().Select(Function(r) r.Split("|"c)(1)), [Is].EqualTo({"sub", "c.txt", "myrep.txt", "報告.txt"}))
+        End Using
+    End Sub
+
+    <Test>
+    Public Sub Rename_InAFolderWhosePathHoldsTheStartPath_RenamesThere()
+        Dim inner As String = Nothing
+        Using main As New MainWindow(setup:=Sub(ftp, root)
+                                                 inner = root & "/tests/" & root.Split("/"c)(2) & "x"
+                                                 ftp.CreateDir(root & "/tests")
+                                                 ftp.CreateDir(inner)
+                                                 TestEnv.PutText(ftp, inner, "a.txt", "a")
+                                                 TestEnv.PutManagement(ftp, root)
+                                             End Sub)
+            Dim node As TreeNode = main.Form.tvDirBrowser.Nodes(0).Nodes(0)
+            main.Form.RaiseEvent_NodeClick(New TreeNodeMouseClickEventArgs(node, MouseButtons.Left, 1, 0, 0))
+            main.Form.RaiseEvent_NodeClick(New TreeNodeMouseClickEventArgs(node.Nodes(0), MouseButtons.Left, 1, 0, 0))
+            Assert.That(Rename(main, "a.txt", "b.txt"), [Is].True)
+            Assert.That(main.Dialogs.Messages.Last(), [Is].EqualTo(MyConst.MsAcc.S01))
+            Assert.That(main.Rows().Select(Function(r) r.Split("|"c)(1)), [Is].EqualTo({"b.txt"}))
+        End Using
+    End Sub
+
+    <Test>
+    Public Sub Rename_AFileWithoutExtensionWithHistory_FailsButReleasesTheLock()
+        Using main As New MainWindow(setup:=Sub(ftp, root)
+                                                 TestEnv.PutText(ftp, root, "README", "2")
+                                                 TestEnv.PutText(ftp, root, "README_001", "1")
+                                                 TestEnv.PutManagement(ftp, root, "1|0|0|/root/README||||yamada", "1|1|0|/root/README_001||||yamada")
+                                             End Sub)
+            Rename(main, "README", "NOTES")
+            Assert.That(main.Dialogs.Showed("E99"), [Is].True)
+            Using ftp As clsBasp21FtpRequest = TestEnv.Connect()
+                Assert.That(ftp.GetDirListForExist(main.Root, "ManagementFileLock.txt"), [Is].False)
+                Assert.That(ftp.GetDirListForExist(main.Root, "README"), [Is].True)
+            End Using
         End Using
     End Sub
 

@@ -120,8 +120,8 @@ Public Class GuardedJobsTests
         Using main As New MainWindow(setup:=Sub(ftp, root)
                                                  TestEnv.PutText(ftp, root, "rep.txt", "3")
                                                  TestEnv.PutText(ftp, root, "rep_001.txt", "1")
-                                                 TestEnv.PutText(ftp, root, "keep.txt", "k")
-                                                 TestEnv.PutManagement(ftp, root, "1|0|0|/root/rep.txt||||yamada", "1|1|0|/root/rep_001.txt|||初版|yamada", "2|0|0|/root/keep.txt||||yamada")
+                                                 TestEnv.PutText(ftp, root, "myrep.txt", "k")
+                                                 TestEnv.PutManagement(ftp, root, "1|0|0|/root/rep.txt||||yamada", "1|1|0|/root/rep_001.txt|||初版|yamada", "2|0|0|/root/myrep.txt||||yamada")
                                              End Sub)
             Dim startPath As String = Config(main, main.Form._Ds.dtConfig.colFtpDefPathColumn)
             Using ftp As New clsBasp21FtpRequest
@@ -132,7 +132,8 @@ Public Class GuardedJobsTests
                 main.Form._Ds.dtManage.Clear()
                 main.Run("GetDsManage", ftp)
                 With main.Form._Ds.dtManage
-                    Dim rows() As DataRow = .Select(.colFilePathColumn.ColumnName & " Like '/root%' AND " & .colFilePathColumn.ColumnName & " Like '%rep%'")
+                    Dim rows() As DataRow = .Select(.colFilePathColumn.ColumnName & " = '/root/rep.txt'")
+                    rows = .Select(.colManagementCodeColumn.ColumnName & " = " & rows(0)(.colManagementCodeColumn).ToString())
                     Assert.That(rows.Any(Function(r) r(.colHistoryCodeColumn).ToString() <> "0"), [Is].True, "Q06 for a file with history")
                     For Each row As DataRow In rows
                         Dim filePath As String = row(.colFilePathColumn).ToString()
@@ -145,9 +146,9 @@ Public Class GuardedJobsTests
                 clsManage.RemoveLockFile(ftp, main.Root)
                 main.Run("SetFileView", main.Run("GetFtpServerList", main.Form.SelectedDir(), True, ftp))
             End Using
-            Assert.That(ServerFiles(main.Root), [Is].EqualTo({"keep.txt"}))
-            Assert.That(Manage(main), [Is].EqualTo({"2|0|0|/root/keep.txt||||yamada"}))
-            Assert.That(main.Rows().Select(Function(r) r.Split("|"c)(1)), [Is].EqualTo({"keep.txt"}))
+            Assert.That(ServerFiles(main.Root), [Is].EqualTo({"myrep.txt"}))
+            Assert.That(Manage(main), [Is].EqualTo({"2|0|0|/root/myrep.txt||||yamada"}))
+            Assert.That(main.Rows().Select(Function(r) r.Split("|"c)(1)), [Is].EqualTo({"myrep.txt"}))
         End Using
     End Sub
 

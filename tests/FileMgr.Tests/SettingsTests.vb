@@ -94,4 +94,31 @@ Public Class SettingsTests
         End Using
     End Sub
 
+    <Test>
+    Public Sub GetDsConfig_EmptyServer_ShowsE07AndKeepsNoRow()
+        Using main As New MainWindow(connect:=False)
+            MainWindow.WriteSettings("/a/b", "yamada")
+            clsFunc.SetConfig("", "FTP_INFO", "FTP_ADDR", TestEnv.InstallRoot & "\Bin\Rireki")
+            Assert.That(main.Run("GetDsConfig"), [Is].False)
+            Assert.That(main.Dialogs.Messages.Last(), Does.StartWith(MyConst.MsAcc.E07))
+            Assert.That(main.Form._Ds.dtConfig.Rows.Count, [Is].EqualTo(0))
+        End Using
+    End Sub
+
+    <Test>
+    Public Sub SysConfig_InitialFolderWithoutSlash_FailsAndKeepsTheSettingsInUse()
+        Using main As New MainWindow()
+            main.Dialogs.Answer(Of FileMgr.frmSysConfig)(
+                Sub(f) f.BeginInvoke(New MethodInvoker(
+                    Sub()
+                        f.txtDefaultPath.Text = "share"
+                        f.btnSave.PerformClick()
+                        f.btnClose.PerformClick()
+                    End Sub)))
+            main.Click(main.Form.tsmSettei_SysConfig)
+            Assert.That(main.Dialogs.Messages.Last(), Does.StartWith(MyConst.MsAcc.E99))
+            Assert.That(main.Form._Ds.dtConfig.Rows(0)(main.Form._Ds.dtConfig.colFtpDefFilePathColumn), [Is].EqualTo(main.Root))
+        End Using
+    End Sub
+
 End Class
