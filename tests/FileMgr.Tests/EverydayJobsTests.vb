@@ -46,9 +46,24 @@ Public Class EverydayJobsTests
             main.Click(main.Form.tsbFile_Refresh)
             Assert.That(main.Dialogs.Showed("S04") AndAlso main.Dialogs.Showed("E99"), [Is].True)
             Assert.That(main.Form.tssProcessInfo.Text, [Is].Not.EqualTo("最新情報に更新しました。"))
+            Assert.That(main.LaysOut(), [Is].True)
             Using ftp As clsBasp21FtpRequest = TestEnv.Connect()
                 Assert.That(ftp.GetDirListForExist(main.Root, "ManagementFile.csv"), [Is].False)
             End Using
+        End Using
+    End Sub
+
+    <Test>
+    Public Sub Refresh_ManagementFileThereButUnreadable_IsNotOfferedForANewOne()
+        Using main As New MainWindow(connect:=False, setup:=Sub(ftp, root) TestEnv.PutManagement(ftp, root, "1|0|0|/root/a.txt||||yamada"))
+            main.Run("GetDsConfig")
+            Dim csv As String = TestEnv.ServerRoot & main.Root & "/ManagementFile.csv"
+            Diagnostics.Process.Start("chown", "root:root " & csv).WaitForExit()
+            Diagnostics.Process.Start("chmod", "400 " & csv).WaitForExit()
+            main.Click(main.Form.tsmFile_Refresh)
+            Assert.That(main.Dialogs.Showed("Q16"), [Is].False)
+            Assert.That(main.Dialogs.Showed("E99"), [Is].True)
+            Assert.That(File.ReadAllText(csv), Does.Contain("/root/a.txt"))
         End Using
     End Sub
 
@@ -77,6 +92,15 @@ Public Class EverydayJobsTests
             main.Run("lvFileView_KeyUp", main.Form.lvFileView, New KeyEventArgs(Keys.Enter))
             Assert.That(main.Form.SelectedDir(), [Is].EqualTo("/root/sub"))
             Assert.That(main.Dialogs.Messages, [Is].Empty)
+        End Using
+    End Sub
+
+    <Test>
+    Public Sub Browse_EnterInTheTreeBeforeAnyFolderIsShown_ShowsE99AndTheWindowStillLaysOut()
+        Using main As New MainWindow(connect:=False)
+            main.Run("tvDirBrowser_KeyUp", main.Form.tvDirBrowser, New KeyEventArgs(Keys.Enter))
+            Assert.That(main.Dialogs.Showed("E99"), [Is].True)
+            Assert.That(main.LaysOut(), [Is].True)
         End Using
     End Sub
 

@@ -85,6 +85,14 @@ Public Class MainWindow
         Run("lvFileView_Click", Form.lvFileView, EventArgs.Empty)
     End Sub
 
+    ''' <summary>True while the window lays out its docked controls: the menu bar follows a wider window.</summary>
+    Public Function LaysOut() As Boolean
+        Dim before As Integer = Form.msMenuBar.Width
+        Form.Width += 20
+        Application.DoEvents()
+        Return Form.msMenuBar.Width = before + 20
+    End Function
+
     Public Shared Sub Wait(ByVal condition As Func(Of Boolean), Optional ByVal seconds As Integer = 20)
         Dim limit As DateTime = DateTime.Now.AddSeconds(seconds)
         Do Until condition()
