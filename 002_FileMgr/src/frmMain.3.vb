@@ -616,13 +616,14 @@ Partial Public Class frmMain
                                         ' A row with history keeps its directory and its "_" suffix
                                         ' and takes the new base name and extension. For example
                                         ' "/docs/report_3.txt" renamed to "summary.txt" becomes
-                                        ' "/docs/summary_3.txt". The stored name must contain "_"
-                                        ' before its last "."; otherwise Substring throws, the lock
-                                        ' is released and the outer Catch shows E99.
+                                        ' "/docs/summary_3.txt", and "/docs/README_001" renamed to
+                                        ' "NOTES" becomes "/docs/NOTES_001". A stored name without
+                                        ' "_" makes Substring throw; the lock is released and the
+                                        ' outer Catch shows E99.
                                         strResultFlName = strName.Substring(0, strName.LastIndexOf("/") + 1) & _
-                                                          strAfterName.Substring(0, strAfterName.LastIndexOf(".")) & _
-                                                          strName.Substring(strName.LastIndexOf("_"), strName.LastIndexOf(".") - strName.LastIndexOf("_")) & _
-                                                          strAfterName.Substring(strAfterName.LastIndexOf("."))
+                                                          Path.GetFileNameWithoutExtension(strAfterName) & _
+                                                          Path.GetFileNameWithoutExtension(strName).Substring(Path.GetFileNameWithoutExtension(strName).LastIndexOf("_")) & _
+                                                          Path.GetExtension(strAfterName)
                                     End If
 
                                     strArgumentPathAfter(intCnt) = strFtpDefaultPath & strResultFlName

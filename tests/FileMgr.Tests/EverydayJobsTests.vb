@@ -258,17 +258,22 @@ Public Class EverydayJobsTests
     End Sub
 
     <Test>
-    Public Sub Rename_AFileWithoutExtensionWithHistory_FailsButReleasesTheLock()
+    Public Sub Rename_AFileWithoutExtension_RenamesItsHistory_AHistoryNameWithoutSuffixFailsButReleasesTheLock()
         Using main As New MainWindow(setup:=Sub(ftp, root)
                                                  TestEnv.PutText(ftp, root, "README", "2")
                                                  TestEnv.PutText(ftp, root, "README_001", "1")
-                                                 TestEnv.PutManagement(ftp, root, "1|0|0|/root/README||||yamada", "1|1|0|/root/README_001||||yamada")
+                                                 TestEnv.PutText(ftp, root, "a.txt", "2")
+                                                 TestEnv.PutText(ftp, root, "old.txt", "1")
+                                                 TestEnv.PutManagement(ftp, root, "1|0|0|/root/README||||yamada", "1|1|0|/root/README_001||||yamada", "2|0|0|/root/a.txt||||yamada", "2|1|0|/root/old.txt||||yamada")
                                              End Sub)
-            Rename(main, "README", "NOTES")
-            Assert.That(main.Dialogs.Showed("E99"), [Is].True)
+            Assert.That(Rename(main, "README", "NOTES"), [Is].True)
+            Assert.That(main.Dialogs.Messages.Last(), [Is].EqualTo(MyConst.MsAcc.S01))
+            Rename(main, "a.txt", "b.txt")
+            Assert.That(main.Dialogs.Messages.Last(), Does.StartWith(MyConst.MsAcc.E99))
             Using ftp As clsBasp21FtpRequest = TestEnv.Connect()
+                Dim listing As String = ftp.GetDir(clsBasp21FtpRequest.LISTTYPE.LT_FILE, main.Root, True, "", 12)
+                Assert.That(listing.Split(ControlChars.Tab).Select(Function(e) e.Split("\"c)(0)), [Is].EquivalentTo({"NOTES", "NOTES_001", "a.txt", "old.txt"}))
                 Assert.That(ftp.GetDirListForExist(main.Root, "ManagementFileLock.txt"), [Is].False)
-                Assert.That(ftp.GetDirListForExist(main.Root, "README"), [Is].True)
             End Using
         End Using
     End Sub
