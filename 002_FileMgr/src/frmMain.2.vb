@@ -67,7 +67,8 @@ Partial Public Class frmMain
             'コントロールを使用不能にする
             ControlControl(False)
 
-            ' This is paired with ResumeLayout on both the success path and the Catch path.
+            ' This is paired with ResumeLayout on the success path, the licence refusal and the
+            ' Catch path.
             Me.SuspendLayout()
 
             ' When the config cannot be read, the form initialises with an unconnected request and
