@@ -183,7 +183,6 @@ FUNCTION_END:
         '2010.10.07!!
         Try
             Dim strDToFilePath As String = clsFunc.GetRegistry & "\bin\TDRireki_VersionStamp.txt"
-            Dim currentVersion() As String
             Dim _sr As System.IO.StreamReader = Nothing
             Dim wc As New WebClient()
             ' DownloadFile overwrites the local copy left by the previous run.
@@ -191,13 +190,11 @@ FUNCTION_END:
             wc.Dispose()
             _sr = New System.IO.StreamReader(strDToFilePath, System.Text.Encoding.GetEncoding(932))
             Dim currentVersionFromFTPStr As String = _sr.ReadToEnd.Replace(vbCrLf, "")
-            Dim currentVersionFromFTP() As String = currentVersionFromFTPStr.Split(".")
             _sr.Close()
             _sr.Dispose()
 
             ' Assembly version text always has four parts: major, minor, build and revision.
             Dim currentVersionStr As String = My.Application.Info.Version.ToString
-            currentVersion = currentVersionStr.Split(".")
 
             ' The parts are compared as numbers, the major part first.
             If New Version(currentVersionFromFTPStr.Trim) > New Version(currentVersionStr) Then

@@ -26,7 +26,6 @@ Partial Public Class frmMain
         Dim strLocalFileName As String                      '選択されているファイル　動的プロパティ(ファイル名)
         Dim strLocalDirPath As String                       '選択されているフォルダ　動的プロパティ
         Dim strKeyFilePath As String                        '選択されているファイル名(前にスラッシュはなしのパス付)
-        Dim strTypeExtension As String                      '選択されているファイルの種類
         Dim strLockFileNmae As String                       '管理ファイルのロックファイル用バッファ
         Dim intCnt As Integer                               '配列添字用ワーク
         Try
@@ -85,7 +84,6 @@ Partial Public Class frmMain
             strLocalFilePath = String.Empty         '選択されているファイル名(パス付)バッファ
             strLocalFileName = String.Empty         '選択されているファイル名(拡張子付)バッファ
             strLocalDirPath = String.Empty          '選択されているフォルダ名バッファ
-            strTypeExtension = String.Empty         '選択されているファイルの種類
             strKeyFilePath = String.Empty           '選択されているファイル名(前にスラッシュはなしのパス付)バッファ
             '選択されているファイル名の取得
             With Me.lvFileView
@@ -93,20 +91,9 @@ Partial Public Class frmMain
                 '動的プロパティに格納
                 strLocalFileName = .Items(.SelectedItems(0).Index).SubItems(1).Text   '選択されているファイル名(拡張子付)
                 '選択されているフォルダ名の取得
-                If strFtpStartPath = "" Then
-                    strLocalDirPath = Me.SelectedDir()  '選択されているフォルダ名
-                Else
-                    ' The tree path is already relative to the FTP start path, as the paths
-                    ' stored in the management list are. For example, start "/share" and node
-                    ' "docs" give "/docs".
-                    strLocalDirPath = Me.SelectedDir()  '選択されているフォルダ名
-                End If
-                '選択されている行の拡張子を取得
-
-                If InStrRev(strLocalFileName, ".") <> 0 Then
-                    '区切り位置(末尾一致)よりも前に１文字以上入っている場合
-                    strTypeExtension = strLocalFileName.Substring(strLocalFileName.LastIndexOf(".") + 1)
-                End If
+                ' The tree path is already relative to the FTP start path, as the paths stored in
+                ' the management list are. For example, start "/share" and node "docs" give "/docs".
+                strLocalDirPath = Me.SelectedDir()  '選択されているフォルダ名
                 '選択されている行のファイルパスを取得
                 strKeyFilePath = .Items(.SelectedItems(0).Index).SubItems(3).Text
             End With
@@ -349,7 +336,6 @@ Partial Public Class frmMain
     '機能説明：      ReNameメニューをクリックした場合に呼ばれます。
     '=========================================================
     Private Sub tsmFile_ReName_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles tsmFile_ReName.Click, tsbFile_ReName.Click
-        Dim strFtpStartPath As String                       'FTP起動パス
         Dim strLocalFileName As String                      '選択されているファイル名
         Dim strLocalDirPath As String                       '選択されているフォルダ名
         Dim strLocalExtension As String                     'ファイル拡張子
@@ -393,14 +379,9 @@ Partial Public Class frmMain
 
             '選択されているファイル名の取得
             With Me.lvFileView
-                strFtpStartPath = _Ds.dtConfig.Rows(0).Item(_Ds.dtConfig.colFtpDefPathColumn).ToString       'FTP起動パス
                 strLocalFileName = .Items(.SelectedItems(0).Index).SubItems(1).Text	    '選択されているファイル名
                 '選択されているフォルダ名の取得
-                If strFtpStartPath = "" Then
-                    strLocalDirPath = Me.SelectedDir()	    '選択されているフォルダ名
-                Else
-                    strLocalDirPath = Me.SelectedDir()	    '選択されているフォルダ名
-                End If
+                strLocalDirPath = Me.SelectedDir()	    '選択されているフォルダ名
                 strLocalExtension = String.Empty
 
                 If InStrRev(strLocalFileName, ".") <> 0 Then '区切り位置(末尾一致)よりも前に１文字以上入っている場合
