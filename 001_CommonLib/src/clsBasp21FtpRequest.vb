@@ -69,10 +69,9 @@ Public Class clsBasp21FtpRequest : Implements IDisposable
     Public Sub LoggingStart()
         ' Any failure is swallowed so that a logging problem never stops the caller.
         Try
-            Dim strAppRoot As String = My.Application.Info.DirectoryPath.ToString()
+            Dim strAppRoot As String = My.Application.Info.DirectoryPath
             Dim strLogPath As String = strAppRoot + "\TD-RirekiKun_Ftp.log"
-            Dim fromers() As String
-            fromers = Nothing
+            Dim strLines() As String = Nothing
             If Not System.IO.File.Exists(strLogPath) Then
                 System.IO.File.Create(strLogPath).Close()
             End If
@@ -86,14 +85,14 @@ Public Class clsBasp21FtpRequest : Implements IDisposable
             Do While sr.Peek() > -1
                 intLine += 1
                 ' Lines are stored from index 1; index 0 stays empty.
-                ReDim Preserve fromers(intLine)
-                fromers(intLine) = sr.ReadLine()
+                ReDim Preserve strLines(intLine)
+                strLines(intLine) = sr.ReadLine()
             Loop
             sr.Close()
             If intLine >= 2000 Then
                 Dim sw As New System.IO.StreamWriter(strLogPath, False, System.Text.Encoding.GetEncoding(932))
                 For i As Integer = intLine - 1999 To intLine
-                    sw.WriteLine(fromers(i))
+                    sw.WriteLine(strLines(i))
                 Next
                 sw.Close()
             End If
@@ -200,12 +199,11 @@ Public Class clsBasp21FtpRequest : Implements IDisposable
 
                 Dim strFTPDirList As String = String.Empty
                 Dim isDir As Boolean = False
-                Dim strDirFileTypes As String = String.Empty
                 Dim strFileAry As String = Nothing
                 Dim strUpdateTimeStamp As String = Nothing
-                ' The long listing (the same value as LISTTYPE.LIST) is fetched even for NLST,
-                ' because type, date and name are parsed out of each line below.
-                Dim vntFtpLs3 = Me._objBaspFtp.GetDir(strCurrentDir, 2)
+                ' The long listing is fetched even for NLST, because type, date and name are
+                ' parsed out of each line below.
+                Dim vntFtpLs3 = Me._objBaspFtp.GetDir(strCurrentDir, LISTTYPE.LIST)
                 strReply = Me._objBaspFtp.GetReply()
                 ' LISTSORT keeps only lines starting "dr" or "-r", with directories first. It
                 ' leaves Nothing when no line qualifies, and the IsArray test below turns that
@@ -218,8 +216,7 @@ Public Class clsBasp21FtpRequest : Implements IDisposable
                     '除外ファイル
                     Dim strNoFiles() As String = (".,..,ManagementFileLock.txt,ManagementFile.csv,ManagementFile.csv.bak,ManagementFileLockBk.txt,NewUploadLock.txt").Split(uc.DeliChars.cComma)
                     For Each strDirFile In vntFtpLs3
-                        Dim IsExits As Boolean = False
-                        IsExits = True
+                        Dim IsExits As Boolean = True
 
                         Dim strReturnOnlyFileName As String = strDirFile.ToString().Substring(strDirFile.ToString().LastIndexOf(" ") + 1)
                         Dim IsPropertyEnd As Boolean = False
@@ -236,17 +233,17 @@ Public Class clsBasp21FtpRequest : Implements IDisposable
                                 ' Padded columns can leave double spaces, which are collapsed
                                 ' here so the tokens below split on single spaces.
                                 tmpDirFile = tmpDirFile.Replace("  ", " ")
-                                Dim strSecond As String = tmpDirFile.Substring(tmpDirFile.LastIndexOf(" ") + 1)
-                                tmpDirFile = tmpDirFile.Replace(" " & strSecond, "")
-                                Dim strMinuite As String = tmpDirFile.Substring(tmpDirFile.LastIndexOf(" ") + 1)
-                                tmpDirFile = tmpDirFile.Replace(" " & strMinuite, "")
-                                Dim strYear As String = tmpDirFile.Substring(tmpDirFile.LastIndexOf(" ") + 1)
-                                tmpDirFile = strYear & " " & strMinuite & " " & strSecond
+                                Dim strTime As String = tmpDirFile.Substring(tmpDirFile.LastIndexOf(" ") + 1)
+                                tmpDirFile = tmpDirFile.Replace(" " & strTime, "")
+                                Dim strDay As String = tmpDirFile.Substring(tmpDirFile.LastIndexOf(" ") + 1)
+                                tmpDirFile = tmpDirFile.Replace(" " & strDay, "")
+                                Dim strMonth As String = tmpDirFile.Substring(tmpDirFile.LastIndexOf(" ") + 1)
+                                tmpDirFile = strMonth & " " & strDay & " " & strTime
                                 ' Either month-day plus a separate time must parse, or all
                                 ' three tokens together must parse. This covers lines that
                                 ' show a time of day as well as lines that show a year in that
                                 ' column.
-                                If (IsDate(strYear & " " & strMinuite) And IsDate(strSecond)) Or IsDate(tmpDirFile) Then
+                                If (IsDate(strMonth & " " & strDay) And IsDate(strTime)) Or IsDate(tmpDirFile) Then
                                     IsPropertyEnd = True
                                 Else
                                     Dim nextDirFile As String = strDirFile.ToString().Replace(" " & strReturnOnlyFileName, "")
@@ -302,7 +299,6 @@ Public Class clsBasp21FtpRequest : Implements IDisposable
                                 strFTPDirList += strReturnOnlyFileName
                             End If
                         End If
-                        strDirFileTypes = String.Empty
                         strUpdateTimeStamp = String.Empty
                         isDir = False
                     Next
@@ -363,13 +359,13 @@ Public Class clsBasp21FtpRequest : Implements IDisposable
                                 While (Not IsPropertyEnd)
                                     Dim tmpDirFile As String = strDirFile.ToString().Replace(" " & strReturnOnlyFileName, "")
                                     tmpDirFile = tmpDirFile.Replace("  ", " ")
-                                    Dim strSecond As String = tmpDirFile.Substring(tmpDirFile.LastIndexOf(" ") + 1)
-                                    tmpDirFile = tmpDirFile.Replace(" " & strSecond, "")
-                                    Dim strMinuite As String = tmpDirFile.Substring(tmpDirFile.LastIndexOf(" ") + 1)
-                                    tmpDirFile = tmpDirFile.Replace(" " & strMinuite, "")
-                                    Dim strYear As String = tmpDirFile.Substring(tmpDirFile.LastIndexOf(" ") + 1)
-                                    tmpDirFile = strYear & " " & strMinuite & " " & strSecond
-                                    If (IsDate(strYear & " " & strMinuite) And IsDate(strSecond)) Or IsDate(tmpDirFile) Then
+                                    Dim strTime As String = tmpDirFile.Substring(tmpDirFile.LastIndexOf(" ") + 1)
+                                    tmpDirFile = tmpDirFile.Replace(" " & strTime, "")
+                                    Dim strDay As String = tmpDirFile.Substring(tmpDirFile.LastIndexOf(" ") + 1)
+                                    tmpDirFile = tmpDirFile.Replace(" " & strDay, "")
+                                    Dim strMonth As String = tmpDirFile.Substring(tmpDirFile.LastIndexOf(" ") + 1)
+                                    tmpDirFile = strMonth & " " & strDay & " " & strTime
+                                    If (IsDate(strMonth & " " & strDay) And IsDate(strTime)) Or IsDate(tmpDirFile) Then
                                         IsPropertyEnd = True
                                     Else
                                         Dim nextDirFile As String = strDirFile.ToString().Replace(" " & strReturnOnlyFileName, "")
@@ -434,7 +430,7 @@ Public Class clsBasp21FtpRequest : Implements IDisposable
         Dim strReturn As String = String.Empty
         Dim strReply As String = String.Empty
         Try
-            Dim vntFtpLs = Me._objBaspFtp.GetDir(strCurrentDir, 2)
+            Dim vntFtpLs = Me._objBaspFtp.GetDir(strCurrentDir, LISTTYPE.LIST)
             strReply = Me._objBaspFtp.GetReply()
             LISTSORT(vntFtpLs)
             If (Information.IsArray(vntFtpLs)) Then
@@ -451,13 +447,13 @@ Public Class clsBasp21FtpRequest : Implements IDisposable
                         While (Not IsPropertyEnd)
                             Dim tmpDirFile As String = strDirFile.ToString().Replace(" " & strReturnOnlyFileName, "")
                             tmpDirFile = tmpDirFile.Replace("  ", " ")
-                            Dim strSecond As String = tmpDirFile.Substring(tmpDirFile.LastIndexOf(" ") + 1)
-                            tmpDirFile = tmpDirFile.Replace(" " & strSecond, "")
-                            Dim strMinuite As String = tmpDirFile.Substring(tmpDirFile.LastIndexOf(" ") + 1)
-                            tmpDirFile = tmpDirFile.Replace(" " & strMinuite, "")
-                            Dim strYear As String = tmpDirFile.Substring(tmpDirFile.LastIndexOf(" ") + 1)
-                            tmpDirFile = strYear & " " & strMinuite & " " & strSecond
-                            If (IsDate(strYear & " " & strMinuite) And IsDate(strSecond)) Or IsDate(tmpDirFile) Then
+                            Dim strTime As String = tmpDirFile.Substring(tmpDirFile.LastIndexOf(" ") + 1)
+                            tmpDirFile = tmpDirFile.Replace(" " & strTime, "")
+                            Dim strDay As String = tmpDirFile.Substring(tmpDirFile.LastIndexOf(" ") + 1)
+                            tmpDirFile = tmpDirFile.Replace(" " & strDay, "")
+                            Dim strMonth As String = tmpDirFile.Substring(tmpDirFile.LastIndexOf(" ") + 1)
+                            tmpDirFile = strMonth & " " & strDay & " " & strTime
+                            If (IsDate(strMonth & " " & strDay) And IsDate(strTime)) Or IsDate(tmpDirFile) Then
                                 IsPropertyEnd = True
                             Else
                                 Dim nextDirFile As String = strDirFile.ToString().Replace(" " & strReturnOnlyFileName, "")
@@ -515,9 +511,9 @@ Public Class clsBasp21FtpRequest : Implements IDisposable
         Dim strReply As String = String.Empty
         Try
             ' Transfers always use binary mode, and any positive result counts as success.
-            Dim ntest = Me._objBaspFtp.GetFile(RemoteDirFile, DownloadLocalPath, FWDMODE.BINRY)
+            Dim nRet = Me._objBaspFtp.GetFile(RemoteDirFile, DownloadLocalPath, FWDMODE.BINRY)
             strReply = Me._objBaspFtp.GetReply()
-            If (ntest > 0) Then bret = True
+            If (nRet > 0) Then bret = True
 
         Catch ex As Exception
             strReply = ex.Message
@@ -532,9 +528,9 @@ Public Class clsBasp21FtpRequest : Implements IDisposable
         Try
             ' PutFile takes the local path first, the reverse of this method's parameter
             ' order.
-            Dim ntest = Me._objBaspFtp.PutFile(UploadLocalFilePath, RemoteDirFile, FWDMODE.BINRY)
+            Dim nRet = Me._objBaspFtp.PutFile(UploadLocalFilePath, RemoteDirFile, FWDMODE.BINRY)
             strReply = Me._objBaspFtp.GetReply()
-            If (ntest > 0) Then bret = True
+            If (nRet > 0) Then bret = True
 
         Catch ex As Exception
             strReply = ex.Message
@@ -547,7 +543,7 @@ Public Class clsBasp21FtpRequest : Implements IDisposable
         Dim bIsExist As Boolean = False
         Dim strReply As String = String.Empty
         Try
-            Dim vntFtpLs3 = Me._objBaspFtp.GetDir(strCurrentDir, 2)
+            Dim vntFtpLs3 = Me._objBaspFtp.GetDir(strCurrentDir, LISTTYPE.LIST)
             strReply = Me._objBaspFtp.GetReply()
             LISTSORT(vntFtpLs3)
             LISTConvNLST(vntFtpLs3, strCurrentDir)
@@ -597,7 +593,7 @@ Public Class clsBasp21FtpRequest : Implements IDisposable
         Dim aryFilePathName As New ArrayList
         Dim strReply As String = String.Empty
         Try
-            Dim vntFtpLs3 = Me._objBaspFtp.GetDir(strCurrentDir, 2)
+            Dim vntFtpLs3 = Me._objBaspFtp.GetDir(strCurrentDir, LISTTYPE.LIST)
             strReply = Me._objBaspFtp.GetReply()
             LISTSORT(vntFtpLs3)
             LISTConvNLST(vntFtpLs3, strCurrentDir)
@@ -650,9 +646,9 @@ Public Class clsBasp21FtpRequest : Implements IDisposable
         Dim bret As Boolean = False
         Dim strReply As String = String.Empty
         Try
-            Dim ntest = Me._objBaspFtp.DeleteFile(RemoteDirFile)
+            Dim nRet = Me._objBaspFtp.DeleteFile(RemoteDirFile)
             strReply = Me._objBaspFtp.GetReply()
-            If (ntest > 0) Then bret = True
+            If (nRet > 0) Then bret = True
 
         Catch ex As Exception
             strReply = ex.Message
@@ -730,13 +726,13 @@ Public Class clsBasp21FtpRequest : Implements IDisposable
                     While (Not IsPropertyEnd)
                         Dim tmpDirFile As String = strDirFile.ToString().Replace(" " & strReturnOnlyFileName, "")
                         tmpDirFile = tmpDirFile.Replace("  ", " ")
-                        Dim strSecond As String = tmpDirFile.Substring(tmpDirFile.LastIndexOf(" ") + 1)
-                        tmpDirFile = tmpDirFile.Replace(" " & strSecond, "")
-                        Dim strMinuite As String = tmpDirFile.Substring(tmpDirFile.LastIndexOf(" ") + 1)
-                        tmpDirFile = tmpDirFile.Replace(" " & strMinuite, "")
-                        Dim strYear As String = tmpDirFile.Substring(tmpDirFile.LastIndexOf(" ") + 1)
-                        tmpDirFile = strYear & " " & strMinuite & " " & strSecond
-                        If (IsDate(strYear & " " & strMinuite) And IsDate(strSecond)) Or IsDate(tmpDirFile) Then
+                        Dim strTime As String = tmpDirFile.Substring(tmpDirFile.LastIndexOf(" ") + 1)
+                        tmpDirFile = tmpDirFile.Replace(" " & strTime, "")
+                        Dim strDay As String = tmpDirFile.Substring(tmpDirFile.LastIndexOf(" ") + 1)
+                        tmpDirFile = tmpDirFile.Replace(" " & strDay, "")
+                        Dim strMonth As String = tmpDirFile.Substring(tmpDirFile.LastIndexOf(" ") + 1)
+                        tmpDirFile = strMonth & " " & strDay & " " & strTime
+                        If (IsDate(strMonth & " " & strDay) And IsDate(strTime)) Or IsDate(tmpDirFile) Then
                             IsPropertyEnd = True
                         Else
                             Dim nextDirFile As String = strDirFile.ToString().Replace(" " & strReturnOnlyFileName, "")
@@ -745,16 +741,13 @@ Public Class clsBasp21FtpRequest : Implements IDisposable
                     End While
                 End If
                 If strDirFile.ToString.StartsWith("-r") And Not strReturnOnlyFileName = "." And Not strReturnOnlyFileName = ".." Then
-                    Dim IsExits As Boolean = True
-                    If IsExits Then
-                        If (Not isDir) Then
-                            If (strFTPDirList.Length > 0) Then strFTPDirList += vbTab
-                            strDirFile = strReturnOnlyFileName & "\" & strCurrentDir & strReturnOnlyFileName
-                            ReDim Preserve strFileAry(i)
-                            strFileAry(i) = strReturnOnlyFileName
-                            i = i + 1
-                            isDir = False
-                        End If
+                    If (Not isDir) Then
+                        If (strFTPDirList.Length > 0) Then strFTPDirList += vbTab
+                        strDirFile = strReturnOnlyFileName & "\" & strCurrentDir & strReturnOnlyFileName
+                        ReDim Preserve strFileAry(i)
+                        strFileAry(i) = strReturnOnlyFileName
+                        i = i + 1
+                        isDir = False
                     End If
                 ElseIf strDirFile.ToString.StartsWith("dr") And Not strReturnOnlyFileName = "." And Not strReturnOnlyFileName = ".." Then
                     If (Not isDir) Then
@@ -783,7 +776,6 @@ Public Class clsBasp21FtpRequest : Implements IDisposable
             For Each objdirfile In ObjLIST
                 Dim strDirFileParh As String = objdirfile.ToString()
                 If objdirfile.ToString.StartsWith("dr") Then
-                    objdirfile = strDirFileParh & "\^"
                     ReDim Preserve ary(iii)
                     ary(iii) = strDirFileParh
                     iii = iii + 1
@@ -822,7 +814,7 @@ Public Class clsBasp21FtpRequest : Implements IDisposable
         Dim bIsDir As Boolean = False
         Dim strReply As String = String.Empty
         Try
-            Dim vntFtpLs2 = Me._objBaspFtp.GetDir(strTargetSite, 2)
+            Dim vntFtpLs2 = Me._objBaspFtp.GetDir(strTargetSite, LISTTYPE.LIST)
             strReply = Me._objBaspFtp.GetReply()
             LISTSORT(vntFtpLs2)
             If (Information.IsArray(vntFtpLs2)) Then
@@ -862,7 +854,7 @@ Public Class clsBasp21FtpRequest : Implements IDisposable
                 Dim strTimeStampArray() As String = strReply.Split(" "c)
                 Dim strDateTime As String = String.Empty
                 If (Information.IsArray(strTimeStampArray)) Then
-                    strDateTime = strTimeStampArray(1).ToString().Trim()
+                    strDateTime = strTimeStampArray(1).Trim()
                     If strDateTime.Length = 14 Then
                         ' Each Insert index already counts the characters inserted before it.
                         ' A 14-character YYYYMMDDhhmmss reply becomes YYYY/MM/DD hh:mm:ss
@@ -872,7 +864,7 @@ Public Class clsBasp21FtpRequest : Implements IDisposable
                         strDateTime = strDateTime.Insert(10, " ")
                         strDateTime = strDateTime.Insert(13, ":")
                         strDateTime = strDateTime.Insert(16, ":")
-                        Console.WriteLine("{0} [{1}] {2}", strFileName, strTimeStampArray(1).ToString.Trim, strDateTime)
+                        Console.WriteLine("{0} [{1}] {2}", strFileName, strTimeStampArray(1).Trim, strDateTime)
                         strTimeStamp = strDateTime
                         ' The offset is counted from 12. The default 12 leaves the server time
                         ' unchanged, 21 adds 9 hours, and 3 subtracts 9 hours.
@@ -903,7 +895,7 @@ Public Class clsBasp21FtpRequest : Implements IDisposable
                 Dim strSizeArray() As String = strReply.Split(" "c)
                 Dim strNum As String = String.Empty
                 If (Information.IsArray(strSizeArray)) Then
-                    strNum = strSizeArray(1).ToString().Trim()
+                    strNum = strSizeArray(1).Trim()
                     ' CLng also takes sizes over 2 GB. The result uses the current culture's
                     ' group separator, for example "1,234,567".
                     strSize = Format(CLng(strNum), "#,##0")
@@ -923,7 +915,7 @@ Public Class clsBasp21FtpRequest : Implements IDisposable
         Dim strUniqueCode As String
         Dim strStart As String
         Try
-            Dim vntFtpLs3 = Me._objBaspFtp.GetDir(strCurrentDir, 2)
+            Dim vntFtpLs3 = Me._objBaspFtp.GetDir(strCurrentDir, LISTTYPE.LIST)
             strReply = Me._objBaspFtp.GetReply()
             LISTSORT(vntFtpLs3)
             LISTConvNLST(vntFtpLs3, strCurrentDir)
@@ -956,7 +948,7 @@ Public Class clsBasp21FtpRequest : Implements IDisposable
         Dim strStart As String
         Dim nCount As Integer = 0
         Try
-            Dim vntFtpLs3 = Me._objBaspFtp.GetDir(strCurrentDir, 2)
+            Dim vntFtpLs3 = Me._objBaspFtp.GetDir(strCurrentDir, LISTTYPE.LIST)
             strReply = Me._objBaspFtp.GetReply()
             LISTSORT(vntFtpLs3)
             LISTConvNLST(vntFtpLs3, strCurrentDir)

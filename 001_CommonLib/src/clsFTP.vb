@@ -18,12 +18,12 @@ Public Class clsFtp
     Private _ftpReq As FtpWebRequest
     Private _Credential As NetworkCredential
 
-    Public Sub New(ByVal strUri As String, ByVal cre As NetworkCredential, ByVal blPasv As Boolean)
+    Public Sub New(ByVal strUri As String, ByVal credential As NetworkCredential, ByVal blPasv As Boolean)
 
         _gstrUri = strUri
         _u = New Uri(_gstrUri)
         _ftpReq = CType(FtpWebRequest.Create(_u), FtpWebRequest)
-        _Credential = cre
+        _Credential = credential
         _ftpReq.Credentials = _Credential
         ' Closes the control connection after the single request, since this request object is
         ' not reused.
@@ -84,7 +84,7 @@ Public Class clsFtp
 
                         If blOk Then
                             If rtnList.Length > 0 Then
-                                rtnList = rtnList & CType(Chr(9), String)
+                                rtnList = rtnList & vbTab
                             End If
 
                             '20150709 ディレクトリ情報のみ取得 START
@@ -119,7 +119,7 @@ Public Class clsFtp
 
                             If blOk Then
                                 If rtnList.Length > 0 Then
-                                    rtnList = rtnList & CType(Chr(9), String)
+                                    rtnList = rtnList & vbTab
                                 End If
                                 rtnList = rtnList & Parent
                             End If

@@ -42,12 +42,10 @@ Public Class clsFunc
         End If
 
         If MStyle = MsgBoxStyle.OkCancel Then
-            ' 32 is MsgBoxStyle.Question, added to OK/Cancel dialogs.
-            MStyle = MStyle + CType(32, MsgBoxStyle)
+            MStyle = MStyle + MsgBoxStyle.Question
         End If
 
-        ' 65536 is MsgBoxStyle.MsgBoxSetForeground, so the dialog comes to the front.
-        Return MsgBox(errMsg, MStyle + CType(65536, MsgBoxStyle), "ＴＤ履歴くん")
+        Return MsgBox(errMsg, MStyle + MsgBoxStyle.MsgBoxSetForeground, "ＴＤ履歴くん")
 
     End Function
 
@@ -170,10 +168,9 @@ Public Class clsFunc
     ''' </summary>
     Public Shared Function CheckFileUsing(ByVal FileName As String, ByRef ReFileName As String) As Boolean
         Dim returnVal As Boolean
-        Dim tokkun As String = GetRegistry() & "\Temp\" & FileName
+        Dim strFilePath As String = GetRegistry() & "\Temp\" & FileName
 
-        Dim fi As New System.IO.FileInfo(tokkun)
-        Dim retsu As String = fi.Name
+        Dim fi As New System.IO.FileInfo(strFilePath)
         If Not fi.Exists Then
             fi = Nothing
             Return False

@@ -40,7 +40,7 @@ Public Class clsManage
             ' Disposes the reader when an exception is thrown between opening and closing it. A
             ' second Dispose after the normal close does nothing more.
             If sr IsNot Nothing Then
-                DirectCast(sr, System.IDisposable).Dispose()
+                sr.Dispose()
             End If
 
         End Try
@@ -97,7 +97,7 @@ Public Class clsManage
             Throw
         Finally
             If sr IsNot Nothing Then
-                DirectCast(sr, System.IDisposable).Dispose()
+                sr.Dispose()
             End If
 
         End Try
@@ -190,7 +190,7 @@ Public Class clsManage
             Throw
         Finally
             If sr IsNot Nothing Then
-                DirectCast(sr, System.IDisposable).Dispose()
+                sr.Dispose()
             End If
 
         End Try
@@ -226,7 +226,7 @@ Public Class clsManage
             Throw
         Finally
             If sr IsNot Nothing Then
-                DirectCast(sr, System.IDisposable).Dispose()
+                sr.Dispose()
             End If
 
         End Try
