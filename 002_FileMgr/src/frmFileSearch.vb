@@ -232,7 +232,7 @@ Public Class frmFileSearch
                 listString = Me.GetListCsvString(frmMain._SelectNodeFile.Replace("\", "/"), objFtp)
 
                 If listString.Equals(frmMain._SelectNodeFile.Replace("\", "/")) = False Then
-                    lists = listString.Split(Chr(9))
+                    lists = listString.Split(vbTab)
 
                     For Each fileName As String In lists
                         If fileName.ToString() <> "" Then
@@ -241,12 +241,12 @@ Public Class frmFileSearch
                             ' walk.
                             If fileName.Substring(fileName.Length - 2).Equals("\^") Then
                                 If dirs.Length > 0 Then
-                                    dirs += Chr(9)
+                                    dirs += vbTab
                                 End If
                                 dirs += fileName.Substring(0, fileName.Length - 2)
                             Else
                                 If files.Length > 0 Then
-                                    files += Chr(9)
+                                    files += vbTab
                                 End If
                                 files += fileName.ToString()
                             End If
@@ -257,7 +257,7 @@ Public Class frmFileSearch
                 End If
 
                 If dirs.Equals(frmMain._SelectNodeFile.Replace("\", "/")) = False Then
-                    dirLists = dirs.Split(Chr(9))
+                    dirLists = dirs.Split(vbTab)
 
                     ' With no folders, dirs is empty and Split yields one empty entry, which
                     ' GetSubFoldersSearch ignores.
@@ -304,7 +304,7 @@ Public Class frmFileSearch
             listString = Me.GetListCsvString(listDirectory, objFtp)
 
             If String.Empty.Equals(listString) = False Then
-                lists = listString.Split(Chr(9))
+                lists = listString.Split(vbTab)
 
                 For Each list In lists
                     If list.Substring(list.Length - 2).Equals("\^") Then
@@ -388,7 +388,7 @@ Public Class frmFileSearch
             If strList.Length = 0 Then
                 Exit Sub
             End If
-            lists = strList.Split(Chr(9))
+            lists = strList.Split(vbTab)
             list1 = Nothing
 
             NodeName = String.Empty

@@ -75,7 +75,7 @@ Partial Public Class frmMain
                 Extensions = Extension.Split(";")
 
                 '更新するファイルの指定
-                xFileName = lvFileView.Items(.SelectedItems(0).Index).SubItems(1).Text.ToString
+                xFileName = lvFileView.Items(.SelectedItems(0).Index).SubItems(1).Text
 
                 'ファイル名チェックを行う
                 If xFileName.Substring(0, 1) = "." Or xFileName.Substring(xFileName.Length - 1, 1) = "." Then
@@ -764,7 +764,7 @@ Partial Public Class frmMain
 
             '更新するファイルのファイルパス
             ' The name comes from the list that has focus, the history list or the file list.
-            xUpdateFile = If(lvRirekiFileView.Focused, lvRirekiFileView, lvFileView).SelectedItems(0).SubItems(1).Text.ToString
+            xUpdateFile = If(lvRirekiFileView.Focused, lvRirekiFileView, lvFileView).SelectedItems(0).SubItems(1).Text
 
             ' Extensions come from the configuration with dots removed, e.g. ".xls;.doc" gives xls
             ' and doc. A trailing ";" yields an empty entry, which the check skips. The test

@@ -49,14 +49,14 @@ Partial Public Class frmMain
                 ext = extbuf.Split(";")
 
                 '選択したファイルが除外拡張子かチェック
-                Dim chkFileName = Me.lvFileView.Items(.SelectedItems(0).Index).SubItems(1).Text.ToString()
+                Dim chkFileName = Me.lvFileView.Items(.SelectedItems(0).Index).SubItems(1).Text
 
                 For i As Integer = 0 To UBound(ext) Step 1
 
                     ' Dots are stripped from the configured list, so each entry is compared as a
                     ' plain suffix of the file name; empty entries from a trailing or doubled ";"
                     ' are skipped.
-                    If chkFileName.Length >= ext(i).Length AndAlso ext(i).ToString = chkFileName.Substring(chkFileName.Length - ext(i).Length) And Not ext(i).ToString = "" Then
+                    If chkFileName.Length >= ext(i).Length AndAlso ext(i) = chkFileName.Substring(chkFileName.Length - ext(i).Length) And Not ext(i) = "" Then
                         If CommonLib.clsFunc.ShowMessage("S05", MsgBoxStyle.Question + MsgBoxStyle.YesNo + MsgBoxStyle.DefaultButton2 + MsgBoxStyle.Critical) = MsgBoxResult.No Then
                             Exit Sub
                         End If

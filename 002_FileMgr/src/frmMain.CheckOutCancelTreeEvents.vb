@@ -96,8 +96,6 @@ Partial Public Class frmMain
             ' The open-file check runs only when a local working copy of the file exists in the
             ' temp folder. Without one, the cancel skips straight to the confirmation.
             If System.IO.File.Exists(_tmpLocalPath & _tmpKey & _FileName) Then
-                Dim _fs As FileStream
-                _fs = Nothing
                 '外部プロセスよりファイルオープン中のチェック
                 If IsUseProcessDaemon(_FileName) Then
                     'ファイルが編集されていないかチェックしてください。

@@ -94,7 +94,6 @@ Partial Public Class frmMain
         Catch ex As Exception
             ' Errors are shown to the user here rather than rethrown, so callers do not see a
             ' failure from this method.
-            Dim intLastError As Integer = Runtime.InteropServices.Marshal.GetLastWin32Error()
             Call ShowMessage("E99", MsgBoxStyle.Exclamation, ex.Message)
         Finally
             Me.Cursor = Cursors.Default

@@ -399,26 +399,24 @@ FUNCTION_END:
     Private Function getInitialDarPath() As String
         ' Returns the saved backup source with CRLF removed, or an empty string when the darPath
         ' file does not exist. It reads code page 932, the same encoding the writer uses.
-        Dim istrSelectNode As String = ""
         Dim ostrSelectNode As String = ""
         Try
 
             'SelectNodeの記録
             Dim strParDarFilePath As String = String.Empty
-            Dim ParButeStream As System.IO.StreamReader = Nothing
+            Dim sr As System.IO.StreamReader = Nothing
 
             'ファイルが存在している場合は読み込む
             strParDarFilePath = clsFunc.GetRegistry & "\Temp\darPath"
             Dim oInfo As New FileInfo(strParDarFilePath)
             If (oInfo.Exists) Then
-                ParButeStream = New System.IO.StreamReader(strParDarFilePath, System.Text.Encoding.GetEncoding(932))
-                ostrSelectNode = ParButeStream.ReadToEnd.Replace(vbCrLf, "")
-                ParButeStream.Close()
-                ParButeStream.Dispose()
+                sr = New System.IO.StreamReader(strParDarFilePath, System.Text.Encoding.GetEncoding(932))
+                ostrSelectNode = sr.ReadToEnd.Replace(vbCrLf, "")
+                sr.Close()
+                sr.Dispose()
             End If
 
-            istrSelectNode = ostrSelectNode
-            Return istrSelectNode
+            Return ostrSelectNode
 
         Catch ex As Exception
             Throw
@@ -434,13 +432,9 @@ FUNCTION_END:
         ' into slashes. For example, "bk\a\b" is stored as "/bk/a/b", the form InitialDar splits.
         ' An empty _SelectNodeFile leaves the file empty, so the next read returns "". The return
         ' value is always an empty string.
-        Dim istrSelectNode As String = ""
-        Dim ostrSelectNode As String = ""
-
         Try
             'SelectNodeの記録
             Dim strParDarFilePath As String = String.Empty
-            Dim ParButeStream As System.IO.StreamReader = Nothing
 
             strParDarFilePath = clsFunc.GetRegistry & "\Temp\darPath"
             Dim sw As New StreamWriter(strParDarFilePath, False, System.Text.Encoding.GetEncoding("shift_jis"))
@@ -452,8 +446,7 @@ FUNCTION_END:
 
             sw.Close()
 
-            istrSelectNode = ostrSelectNode
-            Return istrSelectNode
+            Return ""
 
         Catch ex As Exception
             Throw
@@ -466,12 +459,9 @@ FUNCTION_END:
     Private Sub ReNameDsManage()
         ' Moves ManagementFile.csv to __re__ManagementFile.csv. Nothing is moved when the source
         ' is absent.
-        Dim istrSelectDsManage As String = ""
-        Dim ostrSelectDsManage As String = ""
         Try
             Dim strParDefFilePath As String = String.Empty
             Dim strParNewFilePath As String = String.Empty
-            Dim ParDsMStream As System.IO.StreamReader = Nothing
 
             strParDefFilePath = clsFunc.GetRegistry & "\Temp\ManagementFile.csv"
             strParNewFilePath = clsFunc.GetRegistry & "\Temp\__re__ManagementFile.csv"

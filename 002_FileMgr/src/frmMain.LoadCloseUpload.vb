@@ -329,17 +329,17 @@ Partial Public Class frmMain
             End If
 
             ' ノードを追いかけるためのObjectの作成
-            Dim aa As TreeNode = Nothing
+            Dim node As TreeNode = Nothing
 
             ' The first node whose text equals the last path segment is selected, e.g. "docs/a/b"
             ' matches a node named "b". Nodes with the same name in other folders are checked in
             ' GetAllNodes order.
-            For Each aa In Me.GetAllNodes(tvDirBrowser.Nodes)
+            For Each node In Me.GetAllNodes(tvDirBrowser.Nodes)
                 ' ノード垂れ流し中... 
-                ' aa.Text に 表示したいノード名称 が入る
+                ' node.Text に 表示したいノード名称 が入る
 
-                If aa.Text = _SelectNodeFile.Replace("\", "/").Substring(_SelectNodeFile.Replace("\", "/").LastIndexOf("/") + 1) Then
-                    tvDirBrowser.SelectedNode = aa
+                If node.Text = _SelectNodeFile.Replace("\", "/").Substring(_SelectNodeFile.Replace("\", "/").LastIndexOf("/") + 1) Then
+                    tvDirBrowser.SelectedNode = node
 
                     Exit For
                 End If
@@ -396,8 +396,6 @@ Partial Public Class frmMain
                 Dim shname As String = openFileDlg.FileName
                 ' Keeps only the file name, e.g. "C:\work\a.txt" becomes "a.txt".
                 Dim shname2 As String = System.IO.Path.GetFileName(shname)
-
-                Dim tempEx() As String = _Ds.dtConfig.Rows(0).Item(_Ds.dtConfig.colExtensionColumn).ToString.Replace(".", "").Split(";"c)
 
                 Dim upFileName As String = shname2
                 Dim upFileNameLengthCheck As String = shname2

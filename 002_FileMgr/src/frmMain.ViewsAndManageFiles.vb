@@ -458,7 +458,6 @@ Partial Public Class frmMain
     Private Sub ClearLockFile(ByVal objFtp As clsBasp21FtpRequest)
         Try
             With _Ds.dtConfig
-                Dim FtpDirectoryPath As String = .Rows(0).Item(.colFtpDefPathColumn).ToString()
                 Dim FtpFilePath As String = .Rows(0).Item(.colFtpDefFilePathColumn).ToString()
                 Dim LocalLockFile As String = clsFunc.GetRegistry() & "\Temp\ManagementFileLock.txt"
                 Dim LockFileUser As String = String.Empty

@@ -322,9 +322,9 @@ Public Class frmSysConfig
             'RIGHTで抽出する場合、"4"になるが、
             'SubStringはZeroから抽出する、よう、1を引く必要がある。
 
-            If txtDefaultPath.Text.ToString().Substring(txtDefaultPath.Text.ToString().Length - 1) = "/" _
-                And txtDefaultPath.Text.ToString() <> "/" Then
-                txtDefaultPath.Text = txtDefaultPath.Text.ToString().Substring(0, txtDefaultPath.Text.ToString().Length - 1)
+            If txtDefaultPath.Text.Substring(txtDefaultPath.Text.Length - 1) = "/" _
+                And txtDefaultPath.Text <> "/" Then
+                txtDefaultPath.Text = txtDefaultPath.Text.Substring(0, txtDefaultPath.Text.Length - 1)
             End If
 
             'デフォルトパスは"/"で入力された時　FTPを保存する
@@ -345,7 +345,7 @@ Public Class frmSysConfig
                 Throw New Exception("パッシブFTP")
 
             'タイムゾーン
-            If Not clsFunc.SetConfig(Int(CmbTimeZone.SelectedIndex).ToString, "FTP_INFO", "FTP_TIMEZONE", FilePath) Then _
+            If Not clsFunc.SetConfig(CmbTimeZone.SelectedIndex.ToString, "FTP_INFO", "FTP_TIMEZONE", FilePath) Then _
                 Throw New Exception("タイムゾーン")
 
             '使用者ユーザー名
