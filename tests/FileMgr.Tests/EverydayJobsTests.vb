@@ -1,5 +1,5 @@
 ''' <summary>
-''' Jobs 3 to 11, which need no licence code, through frmMain and its dialogs as the program
+''' The jobs that need no licence code, through frmMain and its dialogs as the program
 ''' creates them, against the real server; then the rules they rest on.
 ''' </summary>
 <TestFixture>

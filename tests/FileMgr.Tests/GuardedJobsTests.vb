@@ -1,5 +1,5 @@
 ''' <summary>
-''' Jobs 12 to 19 call LicenseCheck first; without a licence code they stop there, and that stays
+''' The guarded jobs call LicenseCheck first; without a licence code they stop there, and that stays
 ''' so. Each test here begins behind the check: it drives the frmMain members the handler runs
 ''' after it, in the handler's order, against the real server, and checks what the server and
 ''' ManagementFile.csv then hold. Then the two new dialogs' rules, as the handlers use them.

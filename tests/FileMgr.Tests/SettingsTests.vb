@@ -1,4 +1,4 @@
-''' <summary>Job 2, settings: Bin\Rireki through the KERNEL32 stand-in, frmSysConfig, GetDsConfig.</summary>
+''' <summary>Settings: Bin\Rireki through the KERNEL32 stand-in, frmSysConfig, GetDsConfig.</summary>
 <TestFixture>
 Public Class SettingsTests
 

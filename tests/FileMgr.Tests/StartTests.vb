@@ -1,4 +1,4 @@
-''' <summary>Job 1, start: the program's own start, through My.MyApplication.</summary>
+''' <summary>Start: the program's own start, through My.MyApplication.</summary>
 <TestFixture>
 Public Class StartTests
 
