@@ -235,7 +235,7 @@ Public Class frmFileSearch
                     lists = listString.Split(vbTab)
 
                     For Each fileName As String In lists
-                        If fileName.ToString() <> "" Then
+                        If fileName <> "" Then
                             ' Entries ending in "\^" are folders. The two-character marker is
                             ' stripped and the names are collected tab-separated for the recursive
                             ' walk.
@@ -248,7 +248,7 @@ Public Class frmFileSearch
                                 If files.Length > 0 Then
                                     files += vbTab
                                 End If
-                                files += fileName.ToString()
+                                files += fileName
                             End If
                         End If
                     Next
@@ -314,7 +314,7 @@ Public Class frmFileSearch
                             ' Folder names are kept relative to the selected node. Example: key
                             ' "a/b", folder "x" and entry "y\^" recurse with "x/y", which is
                             ' listed as "<base>/a/b/x/y/".
-                            SearchList = CStr(subFolderName & "/" & list.Substring(0, list.Length - 2))
+                            SearchList = subFolderName & "/" & list.Substring(0, list.Length - 2)
                         End If
                         Me.GetSubFoldersSearch(objFtp, SearchList)
                     Else
@@ -421,10 +421,10 @@ Public Class frmFileSearch
 
                         ' 登録済みファイルが含まれていない場合
                         row = Me._dt.NewRow()
-                        row.Item("ファイル名") = CType(NodeName, Object)
+                        row.Item("ファイル名") = NodeName
                         ' The full path must contain "/", since the folder part is everything
                         ' before the last one.
-                        row.Item("パス") = CType(strFullPath.Substring(0, strFullPath.LastIndexOf("/")), Object)
+                        row.Item("パス") = strFullPath.Substring(0, strFullPath.LastIndexOf("/"))
 
                         Me._dt.Rows.Add(row)
                     End If

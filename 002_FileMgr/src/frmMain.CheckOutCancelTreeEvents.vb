@@ -215,7 +215,7 @@ Partial Public Class frmMain
             Finally
                 ' The FTP object is disposed on every path out of this block, including after an
                 ' explicit Disconnect.
-                If Not (_Ftp Is Nothing) Then DirectCast(_Ftp, IDisposable).Dispose()
+                If Not (_Ftp Is Nothing) Then _Ftp.Dispose()
             End Try
             'コピー前のファイル、フォルダ削除
             If System.IO.File.Exists(_tmpLocalPath & _tmpKey & _FileName) Then
@@ -415,7 +415,7 @@ Partial Public Class frmMain
                 ReNameDsManage()
 
             Finally
-                If Not (_Ftp Is Nothing) Then DirectCast(_Ftp, IDisposable).Dispose()
+                If Not (_Ftp Is Nothing) Then _Ftp.Dispose()
             End Try
             'チェックアウトを取消ししました。
             ShowMessage("S01", MsgBoxStyle.Information)
@@ -965,7 +965,7 @@ Partial Public Class frmMain
                 _Ftp.Disconnect()
 
             Finally
-                If Not (_Ftp Is Nothing) Then DirectCast(_Ftp, IDisposable).Dispose()
+                If Not (_Ftp Is Nothing) Then _Ftp.Dispose()
             End Try
 
             ProcessInfoSet(String.Empty)

@@ -57,7 +57,7 @@ Partial Public Class frmMain
 
                         For intRowCnt As Integer = resultRows.Length - 1 To 0 Step -1
                             If intRowCnt = resultRows.Length - 1 Then
-                                sizeString(resultRows.Length) = objFtp.GetFileSize(strftpdefpath & thisFile.ToString)
+                                sizeString(resultRows.Length) = objFtp.GetFileSize(strftpdefpath & thisFile)
                             Else
                                 sizeString(intRowCnt + 1) = objFtp.GetFileSize(strftpdefpath & resultRows(intRowCnt + 1).Item(Me._Ds.dtRireki.colFilePathColumn.ColumnName).ToString)
                             End If
@@ -65,7 +65,7 @@ Partial Public Class frmMain
                         ' オリジナルファイルの場合
                         sizeString(0) = objFtp.GetFileSize(strftpdefpath & resultRows(0).Item(Me._Ds.dtRireki.colFilePathColumn.ColumnName).ToString)
 
-                        timestamp = objFtp.GetTimeStamp(strftpdefpath & thisFile.ToString, CInt(Me._Ds.dtConfig.Rows(0).Item(Me._Ds.dtConfig.colTimeZoneColumn)))
+                        timestamp = objFtp.GetTimeStamp(strftpdefpath & thisFile, CInt(Me._Ds.dtConfig.Rows(0).Item(Me._Ds.dtConfig.colTimeZoneColumn)))
                         objFtp.Disconnect()
                     End Using
 
