@@ -223,10 +223,8 @@ Public Class EverydayJobsTests
                                              End Sub)
             Assert.That(Rename(main, "rep.txt", "報告.txt"), [Is].True)
             Assert.That(main.Dialogs.Messages.Last(), [Is].EqualTo(MyConst.MsAcc.S01))
+            Assert.That(TestEnv.ServerFiles(main.Root), [Is].EquivalentTo({"sub", "a.txt", "myrep.txt", "報告.txt", "報告_001.txt", "報告_002.txt"}))
             Using ftp As clsBasp21FtpRequest = TestEnv.Connect()
-                Dim listing As String = ftp.GetDir(clsBasp21FtpRequest.LISTTYPE.LT_FILE, main.Root, True, "", 12)
-                Dim names As IEnumerable(Of String) = listing.Split(ControlChars.Tab).Select(Function(e) e.Split("\"c)(0))
-                Assert.That(names, [Is].EquivalentTo({"sub", "a.txt", "myrep.txt", "報告.txt", "報告_001.txt", "報告_002.txt"}))
                 Dim manage As DataTable = clsManage.GetManagementFile(ftp, main.Root & "/ManagementFile.csv", TestEnv.InstallRoot & "\Temp\check.csv")
                 Assert.That(manage.Rows.Cast(Of DataRow)().Select(Function(r) r("colFilePath")), [Is].EquivalentTo({"/root/報告.txt", "/root/報告_001.txt", "/root/報告_002.txt", "/root/myrep.txt"}))
                 Assert.That(ftp.GetDirListForExist(main.Root, "ManagementFileLock.txt"), [Is].False)
@@ -270,9 +268,8 @@ Public Class EverydayJobsTests
             Assert.That(main.Dialogs.Messages.Last(), [Is].EqualTo(MyConst.MsAcc.S01))
             Rename(main, "a.txt", "b.txt")
             Assert.That(main.Dialogs.Messages.Last(), Does.StartWith(MyConst.MsAcc.E99))
+            Assert.That(TestEnv.ServerFiles(main.Root), [Is].EquivalentTo({"NOTES", "NOTES_001", "a.txt", "old.txt"}))
             Using ftp As clsBasp21FtpRequest = TestEnv.Connect()
-                Dim listing As String = ftp.GetDir(clsBasp21FtpRequest.LISTTYPE.LT_FILE, main.Root, True, "", 12)
-                Assert.That(listing.Split(ControlChars.Tab).Select(Function(e) e.Split("\"c)(0)), [Is].EquivalentTo({"NOTES", "NOTES_001", "a.txt", "old.txt"}))
                 Assert.That(ftp.GetDirListForExist(main.Root, "ManagementFileLock.txt"), [Is].False)
             End Using
         End Using

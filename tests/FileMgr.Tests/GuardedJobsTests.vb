@@ -22,13 +22,6 @@ Public Class GuardedJobsTests
         End Using
     End Function
 
-    Private Shared Function ServerFiles(ByVal folder As String) As List(Of String)
-        Using ftp As clsBasp21FtpRequest = TestEnv.Connect()
-            Return ftp.GetDir(clsBasp21FtpRequest.LISTTYPE.LT_FILE, folder, True, "", 12).Split(ControlChars.Tab) _
-                .Where(Function(e) e <> "").Select(Function(e) e.Split("\"c)(0)).ToList()
-        End Using
-    End Function
-
     ''' <summary>A management row of the current file, as the handlers rewrite it.</summary>
     Private Shared Sub ReplaceRow(ByVal main As MainWindow, ByVal filePath As String, ByVal lockFlag As String, ByVal lockUser As String, ByVal checkOutDate As String, ByVal updateUser As String)
         With main.Form._Ds.dtManage
@@ -43,7 +36,7 @@ Public Class GuardedJobsTests
     <Test>
     Public Sub GuardedHandlers_StartedAsTheUserStartsThem_StopAtTheLicenceCheck()
         Using main As New MainWindow(setup:=Sub(ftp, root) TestEnv.PutText(ftp, root, "a.txt", "a"))
-            Dim before As List(Of String) = ServerFiles(main.Root)
+            Dim before As List(Of String) = TestEnv.ServerFiles(main.Root)
             For Each item As ToolStripItem In {main.Form.tsmFile_UpLoad, main.Form.tsmFile_FolderAdd, main.Form.tsmFile_Delete,
                                                main.Form.tsmSousa_CheckOut, main.Form.tsmSousa_CheckIn,
                                                main.Form.tsmSousa_CheckOutCancel, main.Form.tsmSousa_CheckOutCancelAttack}
@@ -58,7 +51,7 @@ Public Class GuardedJobsTests
             main.Dialogs.Messages.Clear()
             main.Run("lvFileView_DragDrop", main.Form.lvFileView, New DragEventArgs(New DataObject(DataFormats.FileDrop, {dropped}), 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy))
             Assert.That(main.Dialogs.Messages.Count, [Is].EqualTo(1))
-            Assert.That(ServerFiles(main.Root), [Is].EqualTo(before))
+            Assert.That(TestEnv.ServerFiles(main.Root), [Is].EqualTo(before))
         End Using
     End Sub
 
@@ -84,7 +77,7 @@ Public Class GuardedJobsTests
                 clsManage.RemoveUpLockFile(ftp, lockPath)
                 main.Run("SetFileView", main.Run("GetFtpServerList", main.Form.SelectedDir(), True, ftp))
             End Using
-            Assert.That(ServerFiles(main.Root), [Is].EquivalentTo({"a.txt", "新規.txt"}))
+            Assert.That(TestEnv.ServerFiles(main.Root), [Is].EquivalentTo({"a.txt", "新規.txt"}))
             Assert.That(main.Rows().Select(Function(r) r.Split("|"c)(1)), [Is].EquivalentTo({"a.txt", "新規.txt"}))
         End Using
     End Sub
@@ -146,7 +139,7 @@ Public Class GuardedJobsTests
                 clsManage.RemoveLockFile(ftp, main.Root)
                 main.Run("SetFileView", main.Run("GetFtpServerList", main.Form.SelectedDir(), True, ftp))
             End Using
-            Assert.That(ServerFiles(main.Root), [Is].EqualTo({"myrep.txt"}))
+            Assert.That(TestEnv.ServerFiles(main.Root), [Is].EqualTo({"myrep.txt"}))
             Assert.That(Manage(main), [Is].EqualTo({"2|0|0|/root/myrep.txt||||yamada"}))
             Assert.That(main.Rows().Select(Function(r) r.Split("|"c)(1)), [Is].EqualTo({"myrep.txt"}))
         End Using
@@ -250,7 +243,7 @@ Public Class GuardedJobsTests
                 Assert.That(TestEnv.GetText(ftp, main.Root & "/a_001.txt"), [Is].EqualTo("original"))
             End Using
             Assert.That(Manage(main), [Is].EqualTo({"1|0|0|/root/a.txt||||yamada", "1|1|0|/root/a_001.txt|||第2版|yamada"}))
-            Assert.That(ServerFiles(main.Root), [Is].EquivalentTo({"a.txt", "a_001.txt"}))
+            Assert.That(TestEnv.ServerFiles(main.Root), [Is].EquivalentTo({"a.txt", "a_001.txt"}))
             Assert.That(main.Rows().Select(Function(r) r.Split("|"c)(1)), [Is].EqualTo({"a.txt"}))
             Assert.That(Directory.Exists(TestEnv.InstallRoot & "/Temp/" & localDir), [Is].False)
         End Using
@@ -340,9 +333,9 @@ Public Class GuardedJobsTests
     Public Sub DragAndDrop_ExistingNamesListed_YesUploadsTheRest_NoUploadsNothing()
         Using main As New MainWindow(setup:=Sub(ftp, root) TestEnv.PutText(ftp, root, "a.txt", "server"))
             Assert.That(Drop(main, DialogResult.No, "a.txt", "b.txt"), [Is].EqualTo(0))
-            Assert.That(ServerFiles(main.Root), [Is].EqualTo({"a.txt"}))
+            Assert.That(TestEnv.ServerFiles(main.Root), [Is].EqualTo({"a.txt"}))
             Assert.That(Drop(main, DialogResult.Yes, "a.txt", "b.txt"), [Is].EqualTo(1))
-            Assert.That(ServerFiles(main.Root), [Is].EquivalentTo({"a.txt", "b.txt"}))
+            Assert.That(TestEnv.ServerFiles(main.Root), [Is].EquivalentTo({"a.txt", "b.txt"}))
             Assert.That(main.Rows().Select(Function(r) r.Split("|"c)(1)), [Is].EquivalentTo({"a.txt", "b.txt"}))
             Using ftp As clsBasp21FtpRequest = TestEnv.Connect()
                 Assert.That(TestEnv.GetText(ftp, main.Root & "/a.txt"), [Is].EqualTo("server"))

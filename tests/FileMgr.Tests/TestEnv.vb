@@ -53,6 +53,14 @@ Public Class TestEnv
         PutText(ftp, folder, "ManagementFile.csv", String.Join("", rows.Select(Function(r) r.Replace("|", vbTab) & vbCrLf)))
     End Sub
 
+    ''' <summary>The names of the files and folders in a server folder, as the program lists them.</summary>
+    Public Shared Function ServerFiles(ByVal folder As String) As List(Of String)
+        Using ftp As clsBasp21FtpRequest = Connect()
+            Return ftp.GetDir(clsBasp21FtpRequest.LISTTYPE.LT_FILE, folder, True, "", 12).Split(ControlChars.Tab) _
+                .Where(Function(e) e <> "").Select(Function(e) e.Split("\"c)(0)).ToList()
+        End Using
+    End Function
+
     ''' <summary>Downloads a server file and returns its text (code page 932), or Nothing.</summary>
     Public Shared Function GetText(ByVal ftp As clsBasp21FtpRequest, ByVal remoteFile As String) As String
         Dim local As String = Path.Combine(InstallRoot, "dl" & Guid.NewGuid().ToString("N"))
